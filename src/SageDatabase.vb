@@ -145,6 +145,7 @@ Public Class SageDatabase
 
 End Class
 
+Namespace Global.FenvaRio.Sage
 Friend Class SageSQL
 
     Private _ConnectionString As String
@@ -371,6 +372,7 @@ Friend Class SageSQL
     End Function
 
 End Class
+End Namespace
 
 ''' <summary>
 ''' These defaults hold until setSwissQRCodeConfiguration stores a copy of another instance.

@@ -480,7 +480,7 @@ Namespace OMObjects
             Get
                 If _IBOFamilleTarifFournisseur IsNot Nothing Then
                     If _P_Unite Is Nothing Then
-                        _P_Unite = New P_Unite(_IBOFamilleTarifFournisseur.Unite)
+                        _P_Unite = New P_Unite(CType(_IBOFamilleTarifFournisseur.Unite, Objets100cLib.IBPUnite))
                     End If
                     Return _P_Unite
                 Else

@@ -5,7 +5,7 @@ Namespace OMObjects
 ''' This class works in two modes. It either wraps a document tax valuation, or, when built without
 ''' one, holds values set through its setters.
 ''' </summary>
-<TypeConverter(GetType(Serializer.SerializableExpandableObjectConverter))> Public Class Valotaxe
+<TypeConverter(GetType(SerializableExpandableObjectConverter))> Public Class Valotaxe
     'Attributes
     Private _IDocValoTaxe As Objets100cLib.IDocValoTaxe
     Private _InverserMontant As Boolean = False

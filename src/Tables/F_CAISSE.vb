@@ -5,7 +5,7 @@ Namespace Tables
 ''' Cash register loaded from the F_Caisse table. The linked customer, collaborators and depot are
 ''' resolved through the object model.
 ''' </summary>
-<TypeConverter(GetType(Serializer.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_Caisse
 
     Private _Client As F_CompteT_Client = Nothing

@@ -5,7 +5,7 @@ Namespace Tables
 ''' Read-only view of an article packaging condition. With no condition, text fields read as an
 ''' empty string and the quantity reads as 0.
 ''' </summary>
-<TypeConverter(GetType(Serializer.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_Condition
 
     Private _IBOArticleCond As Objets100cLib.IBOArticleCond3

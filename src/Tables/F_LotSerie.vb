@@ -9,7 +9,7 @@ Namespace Tables
 ''' Read-only wrapper for one stock lot or serial number, shown in a property grid. It is built
 ''' either from a query row or from a business object.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_LotSerie
     ''' <summary>
     ''' A Nothing row leaves every field at its default, including a Nothing InformationsLibres.

@@ -7,7 +7,7 @@ Namespace Tables
 ''' <summary>
 ''' Wrapper exposing only the title of a payment-terms model.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_ModelR
 
     Sub New(IBOModeleReglement As Objets100cLib.IBOModeleReglement)

@@ -8,7 +8,7 @@ Namespace Tables
 ''' Wrapper for one bill-of-materials line. Related article and depot wrappers are resolved on
 ''' demand.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_Nomenclat
 
     Sub New(IBOArticleNomenclature As IBOArticleNomenclature3)

@@ -7,7 +7,7 @@ Namespace Tables
 ''' <summary>
 ''' Wrapper for one payment-terms line of a third party.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_ReglementT
 
     Sub New(IBOTiersReglement As Objets100cLib.IBOTiersReglement3)

@@ -8,7 +8,7 @@ Namespace Tables
 ''' Wrapper for one production resource. The centralising resource is wrapped as another
 ''' F_RessourceProd.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class F_RessourceProd
 
     Sub New(IBIRessource As IBIRessource)

@@ -7,7 +7,7 @@ Namespace Tables
 ''' <summary>
 ''' Price-category wrapper. Instances are shared through a process-wide cache.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class P_Cattarif
 
     ''' <summary>

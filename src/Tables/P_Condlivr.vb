@@ -7,7 +7,7 @@ Namespace Tables
 ''' <summary>
 ''' Delivery-condition wrapper. It is cached process-wide in the same way as P_Cattarif.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class P_Condlivr
 
     ''' <summary>

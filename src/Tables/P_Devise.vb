@@ -8,7 +8,7 @@ Namespace Tables
 ''' Currency wrapper. The quotation currency and the old quotation currency are wrapped as nested
 ''' P_Devise objects, built lazily.
 ''' </summary>
-<TypeConverter(GetType(Helpers.SerializableExpandableObjectConverter))>
+<TypeConverter(GetType(SerializableExpandableObjectConverter))>
 Public Class P_Devise
 
     Sub New(IBPDevise As Objets100cLib.IBPDevise2)
