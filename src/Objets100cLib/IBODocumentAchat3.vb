@@ -2,7 +2,7 @@ Imports FenvaRio.Sage.ObjetsMetiers
 Imports System.Runtime.InteropServices
 
 Namespace Global.Objets100cLib
-<ComImport, Guid("A7E0B84E-3FE1-4190-9BC4-D9C92EE6D1D0"), TypeIdentifier>
+<ComImport, Guid("A7E0B84E-3FE1-4190-9BC4-D9C92EE6D1D0")>
 Public Interface IBODocumentAchat3
     Inherits IBODocumentPart3
 

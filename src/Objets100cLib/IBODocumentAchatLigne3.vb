@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 Namespace Global.Objets100cLib
 ''' <summary>
 ''' The same interop rules apply here as on the document header type. The Guid is the interface ID
-''' requested from the server. With TypeIdentifier, the Guid plus the full name
+''' requested from the server. The Guid plus the full name
 ''' Objets100cLib.IBODocumentAchatLigne3 decide which embedded copies count as one type, so neither
 ''' may change. Member declaration order gives the vtable slots for early-bound calls, and each
 ''' DispId must keep the server's number. DispIds are scoped to a single interface. That is why
@@ -12,7 +12,7 @@ Namespace Global.Objets100cLib
 ''' on IBODocumentAchat3 without any conflict. Taxe is an indexed property taking a Short position,
 ''' like DO_Coord on the header, and returns a COM interface pointer for that position.
 ''' </summary>
-<ComImport, Guid("B8FCBA5A-B91C-469A-8FE3-3BA2A3D59275"), TypeIdentifier>
+<ComImport, Guid("B8FCBA5A-B91C-469A-8FE3-3BA2A3D59275")>
 Public Interface IBODocumentAchatLigne3
     Inherits IBODocumentPartLigne3
 

@@ -454,7 +454,7 @@ Namespace Objets100cLib
         Property DO_Transfere As Boolean
         Property DO_Type As DocumentType
         Property DepotStockage As IBODepot3
-        Property FactoryDocumentLigne As IBODocumentLigneFactory
+        ReadOnly Property FactoryDocumentLigne As IBODocumentLigneFactory
         ReadOnly Property FactoryDocumentMedia As IBITypeObjectFactory
         ReadOnly Property InfoLibre As IBIValues
         Property Souche As IBISouche
@@ -480,7 +480,6 @@ Namespace Objets100cLib
         Property DO_Colisage As Short
         Property DO_Contact As String
         Property DO_Cours As Double
-        Property DO_Date As Date
         Property DO_DateLivr As Date
         Property DO_DateLivrRealisee As Date
         Property DO_Ecart As Double
@@ -489,7 +488,6 @@ Namespace Objets100cLib
         Property DO_Motif As String
         Property DO_NbFacture As Integer
         Property DO_NoWeb As String
-        Property DO_Piece As String
         Property DO_Provenance As DocumentProvenanceType
         Property DO_Regime As Short
         Property DO_Reliquat As Boolean
@@ -497,13 +495,11 @@ Namespace Objets100cLib
         Property DO_TotalHT As Double
         Property DO_Transaction As Short
         Property DO_TxEscompte As Double
-        Property DO_Type As DocumentType
         Property DO_Valide As Boolean
         Property Devise As IBPDevise2
         Property Expedition As Object
         Property FactoryDocumentAcompte As IBITypeObjectFactory
         Property FactoryDocumentEcheance As IBITypeObjectFactory
-        Property FactoryDocumentLigne As IBODocumentLigneFactory
         Property FraisExpedition As Double
         Property LieuLivraison As IBOClientLivraison3
         Property ModeleReglement As IBOModeleReglement
@@ -556,14 +552,12 @@ Namespace Objets100cLib
         Inherits IBODocumentPartLigne3
         Property AC_RefClient As String
         Property AF_RefFourniss As String
-        Property Article As IBOArticle3
         Property ArticleCompose As IBOArticle3
         Property Client As IBOClient3
         Property DL_CMUP As Double
         Property DL_DateBC As Date
         Property DL_DateBL As Date
         Property DL_DatePL As Date
-        Property DL_FactPoids As Boolean
         Property DL_MontantTTC As Double
         Property DL_NoColis As String
         Property DL_NonLivre As Boolean
@@ -574,14 +568,12 @@ Namespace Objets100cLib
         Property DL_PieceBL As String
         Property DL_PiecePL As String
         Property DL_PrixUnitaire As Double
-        Property DL_Qte As Double
         Property DL_QteBC As Double
         Property DL_QteBL As Double
         Property DL_QtePL As Double
         Property DL_QteRessource As Double
         Property DL_TypePL As DocumentLigneProvenanceType
         Property DO_DateLivr As Date
-        Property DO_Type As DocumentType
         Property DocumentVente As IBODocumentVente3
         Property FactoryDocumentLigneLienCM As IBITypeObjectFactory
         Property IsComposeDeComposant As Boolean
@@ -599,7 +591,6 @@ Namespace Objets100cLib
 
     Public Interface IBODocumentLigneFactory
         Inherits IBITypeObjectFactory
-        ReadOnly Property List As IBICollection
         Function QueryArticle(ByVal pArticle As IBOArticle3, ByVal dDateDe As Date, ByVal dDateA As Date, ByVal TypeDe As DocumentType, ByVal TypeA As DocumentType) As IBICollection
     End Interface
 
@@ -1280,7 +1271,7 @@ Namespace Objets100cLib
         ReadOnly Property FactoryCategorieTarif As IBITypeObjectFactory
         ReadOnly Property FactoryDepot As IBODepotFactory3
         ReadOnly Property FactoryDocumentAchat As IBODocumentFactory3
-        Property FactoryDocumentLigne As IBODocumentLigneFactory
+        ReadOnly Property FactoryDocumentLigne As IBODocumentLigneFactory
         ReadOnly Property FactoryDocumentVente As IBODocumentFactory3
         ReadOnly Property FactoryDossierParam As IBITypeObjectFactory
         Property IsOpen As Boolean
