@@ -46,7 +46,7 @@ Public Class Company
     End Sub
 
     Private Function NewArticle(Reference As String, Designation As String, Prix As Double) As BOArticle3
-        Dim Article As New BOArticle3 With {.AR_Ref = Reference, .AR_Design = Designation, .AR_PrixVen = Prix, .Famille = Famille, .Unite = Unite, .Stream = Cial}
+        Dim Article As New BOArticle3 With {.AR_Ref = Reference, .AR_Design = Designation, .AR_PrixVen = Prix, .Famille = Famille, .Unite = Unite, .Stream = Cial, .AR_SuiviStock = SuiviStockType.SuiviStockTypeCmup}
         Dim Stock As New BOArticleDepot3 With {.Article = Article, .Depot = Depot, .StockReel = 12, .StockReserve = 2}
         CType(Article.FactoryArticleDepot, BITypeObjectFactory).Add(Stock)
         Article.ArticleDepotPrincipal = Stock
