@@ -23,7 +23,7 @@ Public Class ArticleTests
             CType(C.Article1.FactoryArticleCond, BITypeObjectFactory).Add(New BOArticleCond3 With {.EC_Enumere = "Ecrin", .EC_Quantite = 1})
             CType(C.Article1.FactoryArticleMedia, BITypeObjectFactory).Add(New BOArticleMedia3 With {.ME_Fichier = "bague.jpg"})
             CType(C.Article1.FactoryArticleTarifClient, BITypeObjectFactory).Add(New BOArticleTarifClient3 With {.Article = C.Article1, .Client = C.Client, .Prix = 95})
-            CType(C.Article1.FactoryArticleTarifFournisseur, BITypeObjectFactory).Add(New BOArticleTarifFournisseur3 With {.Article = C.Article1, .AF_PrixAch = 40})
+            CType(C.Article1.FactoryArticleTarifFournisseur, BITypeObjectFactory).Add(New BOArticleTarifFournisseur3 With {.Article = C.Article1, .Prix = 40})
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
 
             Dim Article = F_Article.Read(C.Article1, False)

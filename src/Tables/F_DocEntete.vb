@@ -1361,7 +1361,7 @@ Namespace Tables
                                     ' each (rate, base) pair is sent. With none, an empty detail
                                     ' list is sent.
                                     If _IBODocumentVente.Valorisation.Taxes.Count = 1 Then
-                                        BillInformation.VatRate = _IBODocumentVente.Valorisation.Taxes.Item(1).Taux
+                                        BillInformation.VatRate = CDec(_IBODocumentVente.Valorisation.Taxes.Item(1).Taux)
                                     Else
                                         BillInformation.VatRateDetails = New List(Of (Decimal, Decimal))
                                         For Each Taxe As IDocValoTaxe In _IBODocumentVente.Valorisation.Taxes
