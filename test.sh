@@ -3,10 +3,10 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-# Mono (with mkbundle) and libgdiplus come from Debian when missing.
-if ! command -v mono >/dev/null || ! command -v mkbundle >/dev/null || ! ldconfig -p | grep -q libgdiplus; then
+# Mono (with mkbundle), libgdiplus and libsqlite3 come from Debian when missing.
+if ! command -v mono >/dev/null || ! command -v mkbundle >/dev/null || ! ldconfig -p | grep libgdiplus >/dev/null || ! ldconfig -p | grep libsqlite3 >/dev/null; then
   apt-get update
-  DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete libgdiplus
+  DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete libgdiplus libsqlite3-0
 fi
 dotnet build tests/Tests.vbproj -nologo -v q
 RUNNER="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
