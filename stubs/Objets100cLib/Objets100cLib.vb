@@ -860,20 +860,13 @@ Namespace Objets100cLib
     Public Interface IBOTiersPart3
         Inherits IBOTiers3
         Property CT_Num As String
-    End Interface
-
-    Public Interface IBOClient3
-        Inherits IBOTiersPart3
         Property Adresse As IAdresse
         Property BanquePrincipale As IBOTiersBanque3
         Property CT_Ape As String
-        Property CT_Assurance As Double
-        Property CT_BLFact As Short
         Property CT_Classement As String
         Property CT_Coface As String
         Property CT_Commentaire As String
         Property CT_Contact As String
-        Property CT_ControlEnc As ClientEncoursCtrlType
         Property CT_DateCreate As Date
         Property CT_DateFermetureDebut As Date
         Property CT_DateFermetureFin As Date
@@ -883,9 +876,7 @@ Namespace Objets100cLib
         Property CT_Intitule As String
         Property CT_Langue As LangueType
         Property CT_Lettrage As Boolean
-        Property CT_LivrPartielle As Boolean
         Property CT_NotRappel As Boolean
-        Property CT_PrioriteLivr As Short
         Property CT_Qualite As String
         Property CT_Raccourci As String
         Property CT_SautLigne As Short
@@ -908,10 +899,7 @@ Namespace Objets100cLib
         Property CT_SvResultat As Double
         Property CT_Type As TiersType
         Property CT_ValidEch As Boolean
-        Property CatTarif As IBPCategorieTarif
         Property CategorieCompta As IBICategorieCompta
-        Property CentraleAchat As IBOClient3
-        Property CodeRisque As IBPCodeRisque
         Property CompteA As IBOCompteA3
         Property CompteAIFRS As IBOCompteA3
         Property CompteGPrinc As IBOCompteG3
@@ -921,9 +909,6 @@ Namespace Objets100cLib
         Property DernierReglement As Date
         Property DerniereFacture As Date
         Property Devise As IBPDevise2
-        ReadOnly Property FactoryClientLivraison As IBITypeObjectFactory
-        ReadOnly Property FactoryClientTarif As IBOArticleTarifClientFactory3
-        ReadOnly Property FactoryClientTarifFamille As IBOTarifFamilleFactory3
         ReadOnly Property FactoryTiersBanque As IBITypeObjectFactory
         ReadOnly Property FactoryTiersContact As IBITypeObjectFactory
         ReadOnly Property FactoryTiersReglement As IBITypeObjectFactory
@@ -932,13 +917,11 @@ Namespace Objets100cLib
         Property Portefeuille As Double
         Property PortefeuilleCommande As Double
         Property Representant As IBOCollaborateur
-        Property RisqueReel As Double
         Property Solde As Double
         Property SoldeEchus1 As Double
         Property SoldeEchus2 As Double
         Property SoldeEchus3 As Double
         Property SoldeNonEchus As Double
-        Property Statistique(ByVal sElt As Short) As String
         Property TauxEscompte As Double
         Property TauxRFA As Double
         Property TauxReleve As Double
@@ -946,83 +929,31 @@ Namespace Objets100cLib
         Property Telecom As ITelecom
         Property TiersPayeur As IBOTiersPart3
         Property TotalReglement As Double
+    End Interface
+
+    Public Interface IBOClient3
+        Inherits IBOTiersPart3
+        Property CT_Assurance As Double
+        Property CT_BLFact As Short
+        Property CT_ControlEnc As ClientEncoursCtrlType
+        Property CT_LivrPartielle As Boolean
+        Property CT_PrioriteLivr As Short
+        Property CatTarif As IBPCategorieTarif
+        Property CentraleAchat As IBOClient3
+        Property CodeRisque As IBPCodeRisque
+        ReadOnly Property FactoryClientLivraison As IBITypeObjectFactory
+        ReadOnly Property FactoryClientTarif As IBOArticleTarifClientFactory3
+        ReadOnly Property FactoryClientTarifFamille As IBOTarifFamilleFactory3
+        Property RisqueReel As Double
+        Property Statistique(ByVal sElt As Short) As String
         Property LivraisonPrincipal As IBOClientLivraison3
     End Interface
 
     Public Interface IBOFournisseur3
         Inherits IBOTiersPart3
-        Property Adresse As IAdresse
-        Property BanquePrincipale As IBOTiersBanque3
-        Property CT_Ape As String
-        Property CT_Classement As String
-        Property CT_Coface As String
-        Property CT_Commentaire As String
-        Property CT_Contact As String
-        Property CT_DateCreate As Date
-        Property CT_DateFermetureDebut As Date
-        Property CT_DateFermetureFin As Date
-        Property CT_EdiCode As String
-        Property CT_Encours As Double
-        Property CT_Identifiant As String
-        Property CT_Intitule As String
-        Property CT_Langue As LangueType
-        Property CT_Lettrage As Boolean
-        Property CT_NotRappel As Boolean
-        Property CT_Qualite As String
-        Property CT_Raccourci As String
-        Property CT_SautLigne As Short
-        Property CT_Siret As String
-        Property CT_Sommeil As Boolean
-        Property CT_Surveillance As Boolean
-        Property CT_SvCA As Double
-        Property CT_SvCotation As String
-        Property CT_SvDateBilan As Date
-        Property CT_SvDateCreate As Date
-        Property CT_SvDateIncid As Date
-        Property CT_SvDateMaj As Date
-        Property CT_SvEffectif As String
-        Property CT_SvFormeJuri As String
-        Property CT_SvIncident As Short
-        Property CT_SvNbMoisBilan As Short
-        Property CT_SvObjetMaj As String
-        Property CT_SvPrivil As Short
-        Property CT_SvRegul As String
-        Property CT_SvResultat As Double
-        Property CT_Type As TiersType
-        Property CT_ValidEch As Boolean
-        Property CategorieCompta As IBICategorieCompta
-        Property CompteA As IBOCompteA3
-        Property CompteAIFRS As IBOCompteA3
-        Property CompteGPrinc As IBOCompteG3
-        Property DepassementEncours As Double
-        Property DepassementEncours2 As Double
-        Property Depot As IBODepot3
-        Property DernierReglement As Date
-        Property DerniereFacture As Date
-        Property Devise As IBPDevise2
         ReadOnly Property FactoryFournisseurTarif As IBOArticleTarifFournisseurFactory3
         ReadOnly Property FactoryFournisseurTarifFamille As IBITypeObjectFactory
-        ReadOnly Property FactoryTiersBanque As IBITypeObjectFactory
-        ReadOnly Property FactoryTiersContact As IBITypeObjectFactory
-        ReadOnly Property FactoryTiersReglement As IBITypeObjectFactory
-        ReadOnly Property InfoLibre As IBIValues
-        Property ModeleReglement As IBOModeleReglement
-        Property Portefeuille As Double
-        Property PortefeuilleCommande As Double
-        Property Representant As IBOCollaborateur
-        Property Solde As Double
-        Property SoldeEchus1 As Double
-        Property SoldeEchus2 As Double
-        Property SoldeEchus3 As Double
-        Property SoldeNonEchus As Double
         Property Stat(ByVal sElt As Short) As String
-        Property TauxEscompte As Double
-        Property TauxRFA As Double
-        Property TauxReleve As Double
-        Property TauxRemise As Double
-        Property Telecom As ITelecom
-        Property TiersPayeur As IBOTiersPart3
-        Property TotalReglement As Double
     End Interface
 
     Public Interface IBOClientLivraison3

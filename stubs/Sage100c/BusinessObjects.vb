@@ -643,85 +643,92 @@ Namespace Global.Sage100c
         Inherits BOTiers3
         Implements IBOTiersPart3
         Public Property CT_Num As String = "" Implements IBOTiersPart3.CT_Num
+        Public Property Adresse As IAdresse = New Adresse Implements IBOTiersPart3.Adresse
+        Public Property BanquePrincipale As IBOTiersBanque3 Implements IBOTiersPart3.BanquePrincipale
+        Public Property CT_Ape As String = "" Implements IBOTiersPart3.CT_Ape
+        Public Property CT_Classement As String = "" Implements IBOTiersPart3.CT_Classement
+        Public Property CT_Coface As String = "" Implements IBOTiersPart3.CT_Coface
+        Public Property CT_Commentaire As String = "" Implements IBOTiersPart3.CT_Commentaire
+        Public Property CT_Contact As String = "" Implements IBOTiersPart3.CT_Contact
+        Public Property CT_DateCreate As Date Implements IBOTiersPart3.CT_DateCreate
+        Public Property CT_DateFermetureDebut As Date Implements IBOTiersPart3.CT_DateFermetureDebut
+        Public Property CT_DateFermetureFin As Date Implements IBOTiersPart3.CT_DateFermetureFin
+        Public Property CT_EdiCode As String = "" Implements IBOTiersPart3.CT_EdiCode
+        Public Property CT_Encours As Double Implements IBOTiersPart3.CT_Encours
+        Public Property CT_Identifiant As String = "" Implements IBOTiersPart3.CT_Identifiant
+        Public Property CT_Intitule As String = "" Implements IBOTiersPart3.CT_Intitule
+        Public Property CT_Langue As LangueType Implements IBOTiersPart3.CT_Langue
+        Public Property CT_Lettrage As Boolean Implements IBOTiersPart3.CT_Lettrage
+        Public Property CT_NotRappel As Boolean Implements IBOTiersPart3.CT_NotRappel
+        Public Property CT_Qualite As String = "" Implements IBOTiersPart3.CT_Qualite
+        Public Property CT_Raccourci As String = "" Implements IBOTiersPart3.CT_Raccourci
+        Public Property CT_SautLigne As Short Implements IBOTiersPart3.CT_SautLigne
+        Public Property CT_Siret As String = "" Implements IBOTiersPart3.CT_Siret
+        Public Property CT_Sommeil As Boolean Implements IBOTiersPart3.CT_Sommeil
+        Public Property CT_Surveillance As Boolean Implements IBOTiersPart3.CT_Surveillance
+        Public Property CT_SvCA As Double Implements IBOTiersPart3.CT_SvCA
+        Public Property CT_SvCotation As String = "" Implements IBOTiersPart3.CT_SvCotation
+        Public Property CT_SvDateBilan As Date Implements IBOTiersPart3.CT_SvDateBilan
+        Public Property CT_SvDateCreate As Date Implements IBOTiersPart3.CT_SvDateCreate
+        Public Property CT_SvDateIncid As Date Implements IBOTiersPart3.CT_SvDateIncid
+        Public Property CT_SvDateMaj As Date Implements IBOTiersPart3.CT_SvDateMaj
+        Public Property CT_SvEffectif As String = "" Implements IBOTiersPart3.CT_SvEffectif
+        Public Property CT_SvFormeJuri As String = "" Implements IBOTiersPart3.CT_SvFormeJuri
+        Public Property CT_SvIncident As Short Implements IBOTiersPart3.CT_SvIncident
+        Public Property CT_SvNbMoisBilan As Short Implements IBOTiersPart3.CT_SvNbMoisBilan
+        Public Property CT_SvObjetMaj As String = "" Implements IBOTiersPart3.CT_SvObjetMaj
+        Public Property CT_SvPrivil As Short Implements IBOTiersPart3.CT_SvPrivil
+        Public Property CT_SvRegul As String = "" Implements IBOTiersPart3.CT_SvRegul
+        Public Property CT_SvResultat As Double Implements IBOTiersPart3.CT_SvResultat
+        Public Property CT_Type As TiersType Implements IBOTiersPart3.CT_Type
+        Public Property CT_ValidEch As Boolean Implements IBOTiersPart3.CT_ValidEch
+        Public Property CategorieCompta As IBICategorieCompta Implements IBOTiersPart3.CategorieCompta
+        Public Property CompteA As IBOCompteA3 Implements IBOTiersPart3.CompteA
+        Public Property CompteAIFRS As IBOCompteA3 Implements IBOTiersPart3.CompteAIFRS
+        Public Property CompteGPrinc As IBOCompteG3 Implements IBOTiersPart3.CompteGPrinc
+        Public Property DepassementEncours As Double Implements IBOTiersPart3.DepassementEncours
+        Public Property DepassementEncours2 As Double Implements IBOTiersPart3.DepassementEncours2
+        Public Property Depot As IBODepot3 Implements IBOTiersPart3.Depot
+        Public Property DernierReglement As Date Implements IBOTiersPart3.DernierReglement
+        Public Property DerniereFacture As Date Implements IBOTiersPart3.DerniereFacture
+        Public Property Devise As IBPDevise2 Implements IBOTiersPart3.Devise
+        Public Property FactoryTiersBanque As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOTiersPart3.FactoryTiersBanque
+        Public Property FactoryTiersContact As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOTiersPart3.FactoryTiersContact
+        Public Property FactoryTiersReglement As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOTiersPart3.FactoryTiersReglement
+        Public Property InfoLibre As IBIValues = New BIValues Implements IBOTiersPart3.InfoLibre
+        Public Property ModeleReglement As IBOModeleReglement Implements IBOTiersPart3.ModeleReglement
+        Public Property Portefeuille As Double Implements IBOTiersPart3.Portefeuille
+        Public Property PortefeuilleCommande As Double Implements IBOTiersPart3.PortefeuilleCommande
+        Public Property Representant As IBOCollaborateur Implements IBOTiersPart3.Representant
+        Public Property Solde As Double Implements IBOTiersPart3.Solde
+        Public Property SoldeEchus1 As Double Implements IBOTiersPart3.SoldeEchus1
+        Public Property SoldeEchus2 As Double Implements IBOTiersPart3.SoldeEchus2
+        Public Property SoldeEchus3 As Double Implements IBOTiersPart3.SoldeEchus3
+        Public Property SoldeNonEchus As Double Implements IBOTiersPart3.SoldeNonEchus
+        Public Property TauxEscompte As Double Implements IBOTiersPart3.TauxEscompte
+        Public Property TauxRFA As Double Implements IBOTiersPart3.TauxRFA
+        Public Property TauxReleve As Double Implements IBOTiersPart3.TauxReleve
+        Public Property TauxRemise As Double Implements IBOTiersPart3.TauxRemise
+        Public Property Telecom As ITelecom = New Telecom Implements IBOTiersPart3.Telecom
+        Public Property TiersPayeur As IBOTiersPart3 Implements IBOTiersPart3.TiersPayeur
+        Public Property TotalReglement As Double Implements IBOTiersPart3.TotalReglement
     End Class
 
     Partial Public Class BOClient3
         Inherits BOTiersPart3
         Implements IBOClient3
-        Public Property Adresse As IAdresse = New Adresse Implements IBOClient3.Adresse
-        Public Property BanquePrincipale As IBOTiersBanque3 Implements IBOClient3.BanquePrincipale
-        Public Property CT_Ape As String = "" Implements IBOClient3.CT_Ape
         Public Property CT_Assurance As Double Implements IBOClient3.CT_Assurance
         Public Property CT_BLFact As Short Implements IBOClient3.CT_BLFact
-        Public Property CT_Classement As String = "" Implements IBOClient3.CT_Classement
-        Public Property CT_Coface As String = "" Implements IBOClient3.CT_Coface
-        Public Property CT_Commentaire As String = "" Implements IBOClient3.CT_Commentaire
-        Public Property CT_Contact As String = "" Implements IBOClient3.CT_Contact
         Public Property CT_ControlEnc As ClientEncoursCtrlType Implements IBOClient3.CT_ControlEnc
-        Public Property CT_DateCreate As Date Implements IBOClient3.CT_DateCreate
-        Public Property CT_DateFermetureDebut As Date Implements IBOClient3.CT_DateFermetureDebut
-        Public Property CT_DateFermetureFin As Date Implements IBOClient3.CT_DateFermetureFin
-        Public Property CT_EdiCode As String = "" Implements IBOClient3.CT_EdiCode
-        Public Property CT_Encours As Double Implements IBOClient3.CT_Encours
-        Public Property CT_Identifiant As String = "" Implements IBOClient3.CT_Identifiant
-        Public Property CT_Intitule As String = "" Implements IBOClient3.CT_Intitule
-        Public Property CT_Langue As LangueType Implements IBOClient3.CT_Langue
-        Public Property CT_Lettrage As Boolean Implements IBOClient3.CT_Lettrage
         Public Property CT_LivrPartielle As Boolean Implements IBOClient3.CT_LivrPartielle
-        Public Property CT_NotRappel As Boolean Implements IBOClient3.CT_NotRappel
         Public Property CT_PrioriteLivr As Short Implements IBOClient3.CT_PrioriteLivr
-        Public Property CT_Qualite As String = "" Implements IBOClient3.CT_Qualite
-        Public Property CT_Raccourci As String = "" Implements IBOClient3.CT_Raccourci
-        Public Property CT_SautLigne As Short Implements IBOClient3.CT_SautLigne
-        Public Property CT_Siret As String = "" Implements IBOClient3.CT_Siret
-        Public Property CT_Sommeil As Boolean Implements IBOClient3.CT_Sommeil
-        Public Property CT_Surveillance As Boolean Implements IBOClient3.CT_Surveillance
-        Public Property CT_SvCA As Double Implements IBOClient3.CT_SvCA
-        Public Property CT_SvCotation As String = "" Implements IBOClient3.CT_SvCotation
-        Public Property CT_SvDateBilan As Date Implements IBOClient3.CT_SvDateBilan
-        Public Property CT_SvDateCreate As Date Implements IBOClient3.CT_SvDateCreate
-        Public Property CT_SvDateIncid As Date Implements IBOClient3.CT_SvDateIncid
-        Public Property CT_SvDateMaj As Date Implements IBOClient3.CT_SvDateMaj
-        Public Property CT_SvEffectif As String = "" Implements IBOClient3.CT_SvEffectif
-        Public Property CT_SvFormeJuri As String = "" Implements IBOClient3.CT_SvFormeJuri
-        Public Property CT_SvIncident As Short Implements IBOClient3.CT_SvIncident
-        Public Property CT_SvNbMoisBilan As Short Implements IBOClient3.CT_SvNbMoisBilan
-        Public Property CT_SvObjetMaj As String = "" Implements IBOClient3.CT_SvObjetMaj
-        Public Property CT_SvPrivil As Short Implements IBOClient3.CT_SvPrivil
-        Public Property CT_SvRegul As String = "" Implements IBOClient3.CT_SvRegul
-        Public Property CT_SvResultat As Double Implements IBOClient3.CT_SvResultat
-        Public Property CT_Type As TiersType Implements IBOClient3.CT_Type
-        Public Property CT_ValidEch As Boolean Implements IBOClient3.CT_ValidEch
         Public Property CatTarif As IBPCategorieTarif Implements IBOClient3.CatTarif
-        Public Property CategorieCompta As IBICategorieCompta Implements IBOClient3.CategorieCompta
         Public Property CentraleAchat As IBOClient3 Implements IBOClient3.CentraleAchat
         Public Property CodeRisque As IBPCodeRisque Implements IBOClient3.CodeRisque
-        Public Property CompteA As IBOCompteA3 Implements IBOClient3.CompteA
-        Public Property CompteAIFRS As IBOCompteA3 Implements IBOClient3.CompteAIFRS
-        Public Property CompteGPrinc As IBOCompteG3 Implements IBOClient3.CompteGPrinc
-        Public Property DepassementEncours As Double Implements IBOClient3.DepassementEncours
-        Public Property DepassementEncours2 As Double Implements IBOClient3.DepassementEncours2
-        Public Property Depot As IBODepot3 Implements IBOClient3.Depot
-        Public Property DernierReglement As Date Implements IBOClient3.DernierReglement
-        Public Property DerniereFacture As Date Implements IBOClient3.DerniereFacture
-        Public Property Devise As IBPDevise2 Implements IBOClient3.Devise
         Public Property FactoryClientLivraison As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOClient3.FactoryClientLivraison
         Public Property FactoryClientTarif As IBOArticleTarifClientFactory3 = New BOArticleTarifClientFactory3 Implements IBOClient3.FactoryClientTarif
         Public Property FactoryClientTarifFamille As IBOTarifFamilleFactory3 = New BOTarifFamilleFactory3 Implements IBOClient3.FactoryClientTarifFamille
-        Public Property FactoryTiersBanque As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOClient3.FactoryTiersBanque
-        Public Property FactoryTiersContact As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOClient3.FactoryTiersContact
-        Public Property FactoryTiersReglement As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOClient3.FactoryTiersReglement
-        Public Property InfoLibre As IBIValues = New BIValues Implements IBOClient3.InfoLibre
-        Public Property ModeleReglement As IBOModeleReglement Implements IBOClient3.ModeleReglement
-        Public Property Portefeuille As Double Implements IBOClient3.Portefeuille
-        Public Property PortefeuilleCommande As Double Implements IBOClient3.PortefeuilleCommande
-        Public Property Representant As IBOCollaborateur Implements IBOClient3.Representant
         Public Property RisqueReel As Double Implements IBOClient3.RisqueReel
-        Public Property Solde As Double Implements IBOClient3.Solde
-        Public Property SoldeEchus1 As Double Implements IBOClient3.SoldeEchus1
-        Public Property SoldeEchus2 As Double Implements IBOClient3.SoldeEchus2
-        Public Property SoldeEchus3 As Double Implements IBOClient3.SoldeEchus3
-        Public Property SoldeNonEchus As Double Implements IBOClient3.SoldeNonEchus
         Private ReadOnly _Statistique As New Dictionary(Of Short, String)
         Public Property Statistique(ByVal sElt As Short) As String Implements IBOClient3.Statistique
             Get
@@ -731,83 +738,14 @@ Namespace Global.Sage100c
                 _Statistique(sElt) = value
             End Set
         End Property
-        Public Property TauxEscompte As Double Implements IBOClient3.TauxEscompte
-        Public Property TauxRFA As Double Implements IBOClient3.TauxRFA
-        Public Property TauxReleve As Double Implements IBOClient3.TauxReleve
-        Public Property TauxRemise As Double Implements IBOClient3.TauxRemise
-        Public Property Telecom As ITelecom = New Telecom Implements IBOClient3.Telecom
-        Public Property TiersPayeur As IBOTiersPart3 Implements IBOClient3.TiersPayeur
-        Public Property TotalReglement As Double Implements IBOClient3.TotalReglement
         Public Property LivraisonPrincipal As IBOClientLivraison3 Implements IBOClient3.LivraisonPrincipal
     End Class
 
     Partial Public Class BOFournisseur3
         Inherits BOTiersPart3
         Implements IBOFournisseur3
-        Public Property Adresse As IAdresse = New Adresse Implements IBOFournisseur3.Adresse
-        Public Property BanquePrincipale As IBOTiersBanque3 Implements IBOFournisseur3.BanquePrincipale
-        Public Property CT_Ape As String = "" Implements IBOFournisseur3.CT_Ape
-        Public Property CT_Classement As String = "" Implements IBOFournisseur3.CT_Classement
-        Public Property CT_Coface As String = "" Implements IBOFournisseur3.CT_Coface
-        Public Property CT_Commentaire As String = "" Implements IBOFournisseur3.CT_Commentaire
-        Public Property CT_Contact As String = "" Implements IBOFournisseur3.CT_Contact
-        Public Property CT_DateCreate As Date Implements IBOFournisseur3.CT_DateCreate
-        Public Property CT_DateFermetureDebut As Date Implements IBOFournisseur3.CT_DateFermetureDebut
-        Public Property CT_DateFermetureFin As Date Implements IBOFournisseur3.CT_DateFermetureFin
-        Public Property CT_EdiCode As String = "" Implements IBOFournisseur3.CT_EdiCode
-        Public Property CT_Encours As Double Implements IBOFournisseur3.CT_Encours
-        Public Property CT_Identifiant As String = "" Implements IBOFournisseur3.CT_Identifiant
-        Public Property CT_Intitule As String = "" Implements IBOFournisseur3.CT_Intitule
-        Public Property CT_Langue As LangueType Implements IBOFournisseur3.CT_Langue
-        Public Property CT_Lettrage As Boolean Implements IBOFournisseur3.CT_Lettrage
-        Public Property CT_NotRappel As Boolean Implements IBOFournisseur3.CT_NotRappel
-        Public Property CT_Qualite As String = "" Implements IBOFournisseur3.CT_Qualite
-        Public Property CT_Raccourci As String = "" Implements IBOFournisseur3.CT_Raccourci
-        Public Property CT_SautLigne As Short Implements IBOFournisseur3.CT_SautLigne
-        Public Property CT_Siret As String = "" Implements IBOFournisseur3.CT_Siret
-        Public Property CT_Sommeil As Boolean Implements IBOFournisseur3.CT_Sommeil
-        Public Property CT_Surveillance As Boolean Implements IBOFournisseur3.CT_Surveillance
-        Public Property CT_SvCA As Double Implements IBOFournisseur3.CT_SvCA
-        Public Property CT_SvCotation As String = "" Implements IBOFournisseur3.CT_SvCotation
-        Public Property CT_SvDateBilan As Date Implements IBOFournisseur3.CT_SvDateBilan
-        Public Property CT_SvDateCreate As Date Implements IBOFournisseur3.CT_SvDateCreate
-        Public Property CT_SvDateIncid As Date Implements IBOFournisseur3.CT_SvDateIncid
-        Public Property CT_SvDateMaj As Date Implements IBOFournisseur3.CT_SvDateMaj
-        Public Property CT_SvEffectif As String = "" Implements IBOFournisseur3.CT_SvEffectif
-        Public Property CT_SvFormeJuri As String = "" Implements IBOFournisseur3.CT_SvFormeJuri
-        Public Property CT_SvIncident As Short Implements IBOFournisseur3.CT_SvIncident
-        Public Property CT_SvNbMoisBilan As Short Implements IBOFournisseur3.CT_SvNbMoisBilan
-        Public Property CT_SvObjetMaj As String = "" Implements IBOFournisseur3.CT_SvObjetMaj
-        Public Property CT_SvPrivil As Short Implements IBOFournisseur3.CT_SvPrivil
-        Public Property CT_SvRegul As String = "" Implements IBOFournisseur3.CT_SvRegul
-        Public Property CT_SvResultat As Double Implements IBOFournisseur3.CT_SvResultat
-        Public Property CT_Type As TiersType Implements IBOFournisseur3.CT_Type
-        Public Property CT_ValidEch As Boolean Implements IBOFournisseur3.CT_ValidEch
-        Public Property CategorieCompta As IBICategorieCompta Implements IBOFournisseur3.CategorieCompta
-        Public Property CompteA As IBOCompteA3 Implements IBOFournisseur3.CompteA
-        Public Property CompteAIFRS As IBOCompteA3 Implements IBOFournisseur3.CompteAIFRS
-        Public Property CompteGPrinc As IBOCompteG3 Implements IBOFournisseur3.CompteGPrinc
-        Public Property DepassementEncours As Double Implements IBOFournisseur3.DepassementEncours
-        Public Property DepassementEncours2 As Double Implements IBOFournisseur3.DepassementEncours2
-        Public Property Depot As IBODepot3 Implements IBOFournisseur3.Depot
-        Public Property DernierReglement As Date Implements IBOFournisseur3.DernierReglement
-        Public Property DerniereFacture As Date Implements IBOFournisseur3.DerniereFacture
-        Public Property Devise As IBPDevise2 Implements IBOFournisseur3.Devise
         Public Property FactoryFournisseurTarif As IBOArticleTarifFournisseurFactory3 = New BOArticleTarifFournisseurFactory3 Implements IBOFournisseur3.FactoryFournisseurTarif
         Public Property FactoryFournisseurTarifFamille As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOFournisseur3.FactoryFournisseurTarifFamille
-        Public Property FactoryTiersBanque As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOFournisseur3.FactoryTiersBanque
-        Public Property FactoryTiersContact As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOFournisseur3.FactoryTiersContact
-        Public Property FactoryTiersReglement As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOFournisseur3.FactoryTiersReglement
-        Public Property InfoLibre As IBIValues = New BIValues Implements IBOFournisseur3.InfoLibre
-        Public Property ModeleReglement As IBOModeleReglement Implements IBOFournisseur3.ModeleReglement
-        Public Property Portefeuille As Double Implements IBOFournisseur3.Portefeuille
-        Public Property PortefeuilleCommande As Double Implements IBOFournisseur3.PortefeuilleCommande
-        Public Property Representant As IBOCollaborateur Implements IBOFournisseur3.Representant
-        Public Property Solde As Double Implements IBOFournisseur3.Solde
-        Public Property SoldeEchus1 As Double Implements IBOFournisseur3.SoldeEchus1
-        Public Property SoldeEchus2 As Double Implements IBOFournisseur3.SoldeEchus2
-        Public Property SoldeEchus3 As Double Implements IBOFournisseur3.SoldeEchus3
-        Public Property SoldeNonEchus As Double Implements IBOFournisseur3.SoldeNonEchus
         Private ReadOnly _Stat As New Dictionary(Of Short, String)
         Public Property Stat(ByVal sElt As Short) As String Implements IBOFournisseur3.Stat
             Get
@@ -817,13 +755,6 @@ Namespace Global.Sage100c
                 _Stat(sElt) = value
             End Set
         End Property
-        Public Property TauxEscompte As Double Implements IBOFournisseur3.TauxEscompte
-        Public Property TauxRFA As Double Implements IBOFournisseur3.TauxRFA
-        Public Property TauxReleve As Double Implements IBOFournisseur3.TauxReleve
-        Public Property TauxRemise As Double Implements IBOFournisseur3.TauxRemise
-        Public Property Telecom As ITelecom = New Telecom Implements IBOFournisseur3.Telecom
-        Public Property TiersPayeur As IBOTiersPart3 Implements IBOFournisseur3.TiersPayeur
-        Public Property TotalReglement As Double Implements IBOFournisseur3.TotalReglement
     End Class
 
     Partial Public Class BOClientLivraison3
