@@ -185,7 +185,7 @@ Friend Class SageSQL
             If schemaName <> "" Then
                 ' A schema named s1 gives the prefix "[s1]." for table names, which GetSchema
                 ' returns.
-                _DatabaseSchema &= String.Format("[{0}].", schemaName)
+                _DatabaseSchema = String.Format("[{0}].", schemaName)
             End If
         Catch ex As Exception
             ' Any failure leaves table names without a schema prefix.
