@@ -167,8 +167,7 @@ Public Class SqlTablesTests
             Assert.Equal("FF-12", Document.DO_FactureFrs)
             Assert.Equal("Caisse boutique", Document.CA_No.CA_Intitule)
             Assert.Equal("Blanc", Document.CO_NoCaissier.CO_Nom)
-            ' As documented, a sales document shows its own date here, not the column DO_DateExpedition.
-            Assert.Equal(#3/15/2024#, Document.DO_DateExpedition)
+            Assert.Equal(#3/20/2024#, Document.DO_DateExpedition)
 
             ' A header built from one of its lines reads the same columns.
             SageDatabase.ClearCache()

@@ -1116,10 +1116,10 @@ Namespace Tables
         <DisplayName("Date d'expédition")>
         Public ReadOnly Property DO_DateExpedition As Date
             Get
-                ' For sales documents this returns the document date. Other documents give
-                ' Nothing.
+                ' For sales documents this returns the date read from F_DOCENTETE (Nothing
+                ' without SQL or without a row). Other documents give Nothing.
                 If _IBODocumentVente IsNot Nothing Then
-                    DO_DateExpedition = _IBODocumentVente.DO_Date
+                    DO_DateExpedition = _DO_DateExpedition
                 Else
                     DO_DateExpedition = Nothing
                 End If
