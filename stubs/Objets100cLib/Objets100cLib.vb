@@ -1,7 +1,8 @@
 ' Stand-in for Sage 100c's COM type library Objets100cLib, written for this project: only the
 ' interfaces, members and enums that the library calls, with the types its callers need. The
 ' objects implementing them are in stubs/Sage100c; the interfaces declared in src/Objets100cLib
-' are the library's own and are not declared again here.
+' are the library's own and are not declared again here: a member that returns one of them is
+' typed Object, and the library casts it to its own interface.
 Namespace Objets100cLib
 
     Public Enum ArticleType
