@@ -25,7 +25,7 @@ Public Class SageDatabase
 
         ModuleMain.CIALApplication = Nothing
         ModuleMain.CPTAApplication = Nothing
-        ModuleMain.CIALApplication = Nothing
+        ModuleMain.MultiMediaFolder = ""
         ModuleMain.SageSQL = Nothing
         ModuleMain.DossierParamCial = Nothing
         ModuleMain.WiseUpScribeDatabase = Nothing

@@ -35,7 +35,9 @@ Public Class InitTests
     <Fact>
     Public Sub InitWithAccountingApplication()
         Using C As New Company
+            SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
             SageDatabase.Init(CType(C.Cpta, BSCPTAApplication100c))
+            Assert.Equal("", ModuleMain.MultiMediaFolder)
             Assert.Same(C.Cpta, ModuleMain.CPTAApplication)
             Assert.Null(ModuleMain.CIALApplication)
         End Using
@@ -105,12 +107,15 @@ Public Class DocumentTests
         Using C As New Company
             Dim Avoir = C.NewInvoice("FA0002", DocumentType.DocumentTypeVenteFacture, -1)
             Avoir.DO_Provenance = DocumentProvenanceType.DocProvenanceAvoir
+            Dim Line = CType(Avoir.FactoryDocumentLigne.List(1), BODocumentVenteLigne3)
+            CType(Line.Valorisation.Taxes, BICollection).Add(New DocValoTaxe With {.Code = "C20", .Taux = 20, .BaseCalcul = -100, .Montant = -20})
             Dim Plain = C.NewInvoice("FA0003", DocumentType.DocumentTypeVenteFacture, -1)
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
             Dim Document = F_DocEntete.Read(Avoir)
             Assert.Equal("Facture d'avoir", Document.Type)
             Assert.Equal(200.0, Document.DO_TotalHT)
             Assert.Equal(242.0, Document.Valorisation.TotalTTC)
+            Assert.Equal(20.0, Document.Lignes(0).Valorisation.Taxe01.Montant)
             Assert.Equal(-200.0, F_DocEntete.Read(Plain).DO_TotalHT)
         End Using
     End Sub

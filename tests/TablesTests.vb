@@ -125,7 +125,7 @@ Public Class OtherTablesTests
             Dim Emplacement As New BODepotEmplacement With {.DP_Code = "A1", .DP_Intitule = "Allée 1"}
             CType(C.Article1.FactoryArticleDepot.List(1), BOArticleDepot3).EmplacementPrincipal = Emplacement
             Dim Analytique As New BPAnalytique3 With {.A_Intitule = "Affaires"}
-            Dim CompteA As New BOCompteA3 With {.CA_Num = "AFF01", .CA_Intitule = "Salon", .Analytique = Analytique}
+            Dim CompteA As New BOCompteA3 With {.CA_Num = "AFF01", .CA_Intitule = "Salon", .Analytique = Analytique, .CA_Domaine = CompteADomaineType.CompteADomaineTypeAchat}
             Dim Categorie As New BPCategorieTarif With {.CT_Intitule = "Détaillants"}
             Dim Condition As New BPConditionLivraison With {.C_Intitule = "Franco"}
             Dim Gamme As New BPGamme With {.G_Intitule = "Taille"}
@@ -141,6 +141,8 @@ Public Class OtherTablesTests
             Assert.Same(F_Collaborateur.Read(C.Collaborateur), F_Collaborateur.Read(C.Collaborateur))
             Assert.Equal("Martin", F_Collaborateur.Read(C.Collaborateur).CO_Nom)
             Assert.Equal("Salon", F_CompteA.Read(CompteA).CA_Intitule)
+            Assert.Equal("Affaires", F_CompteA.Read(CompteA).A_Intitule)
+            Assert.Equal("Achat", F_CompteA.Read(CompteA).Domaine)
             Assert.NotSame(F_CompteA.Read(CompteA), F_CompteA.Read(New BOCompteA3 With {.CA_Num = "AFF01", .Analytique = New BPAnalytique3 With {.A_Intitule = "Autre"}}))
             Assert.Same(P_Cattarif.Read(Categorie), P_Cattarif.Read(Categorie))
             Assert.Equal("Détaillants", P_Cattarif.Read(Categorie).C_Intitule)

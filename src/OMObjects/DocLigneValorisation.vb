@@ -36,6 +36,15 @@ Public Class DocLigneValorisation
         _TotalTaxesBaseMontant = 0
         _TotalTaxesBaseMontantDev = 0
 
+        'inversion de signe dans le montant
+        If IBODocumentVenteLigne IsNot Nothing AndAlso (IBODocumentVenteLigne.DocumentVente.DO_Type = DocumentType.DocumentTypeVenteFacture Or IBODocumentVenteLigne.DocumentVente.DO_Type = DocumentType.DocumentTypeVenteFactureCpta) AndAlso (IBODocumentVenteLigne.DocumentVente.DO_Provenance = DocumentProvenanceType.DocProvenanceAvoir Or IBODocumentVenteLigne.DocumentVente.DO_Provenance = DocumentProvenanceType.DocProvenanceRetour) Then
+            ' Only a standard or accounting invoice whose provenance is a credit note or a return
+            ' is flagged. The flag switches the amount getters to Math.Abs, so -120.5 becomes
+            ' 120.5. Abs is used rather than negation, so a value that is already positive stays
+            ' positive.
+            _InverserMontant = True
+        End If
+
         ' Without a valuation, the totals stay 0 and no tax slot is filled, so the lookup methods
         ' return 0 or "".
         If (_IDocLigneValorisation IsNot Nothing) Then
@@ -86,14 +95,6 @@ Public Class DocLigneValorisation
             End If
         End If
 
-        'inversion de signe dans le montant
-        If IBODocumentVenteLigne IsNot Nothing AndAlso (IBODocumentVenteLigne.DocumentVente.DO_Type = DocumentType.DocumentTypeVenteFacture Or IBODocumentVenteLigne.DocumentVente.DO_Type = DocumentType.DocumentTypeVenteFactureCpta) AndAlso (IBODocumentVenteLigne.DocumentVente.DO_Provenance = DocumentProvenanceType.DocProvenanceAvoir Or IBODocumentVenteLigne.DocumentVente.DO_Provenance = DocumentProvenanceType.DocProvenanceRetour) Then
-            ' Only a standard or accounting invoice whose provenance is a credit note or a return
-            ' is flagged. The flag switches the amount getters to Math.Abs, so -120.5 becomes
-            ' 120.5. Abs is used rather than negation, so a value that is already positive stays
-            ' positive.
-            _InverserMontant = True
-        End If
     End Sub
 
     ''' <summary>

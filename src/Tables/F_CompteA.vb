@@ -165,7 +165,7 @@ Namespace Tables
             Get
                 If Not _IBOCompteA3 Is Nothing Then
                     If Not _IBOCompteA3.Analytique Is Nothing Then
-                        Return _IBOCompteA3.Analyse.A_Intitule
+                        Return _IBOCompteA3.Analytique.A_Intitule
                     Else
                         Return ""
                     End If
@@ -229,9 +229,9 @@ Namespace Tables
                 If Not _IBOCompteA3 Is Nothing Then
                     Select Case _IBOCompteA3.CA_Domaine
                         Case Objets100cLib.CompteADomaineType.CompteADomaineTypeAchat
-                            Return "Vente"
-                        Case Objets100cLib.CompteADomaineType.CompteADomaineTypeVente
                             Return "Achat"
+                        Case Objets100cLib.CompteADomaineType.CompteADomaineTypeVente
+                            Return "Vente"
                         Case Objets100cLib.CompteADomaineType.CompteADomaineTypeVenteAchat
                             Return "Les deux"
                         Case Else

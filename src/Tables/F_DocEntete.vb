@@ -1197,11 +1197,9 @@ Namespace Tables
                                     Bill.Account = IBAN
                                     Bill.Debtor = New Codecrete.SwissQRBill.Generator.Address()
 
-                                    ' _ComptePayeur is filled only by the CT_NumPayeur getter, and
-                                    ' this getter does not read it. The payer becomes the debtor
-                                    ' only if CT_NumPayeur was read earlier on this instance.
-                                    ' Otherwise the client from DO_Tiers is used.
-                                    If _ComptePayeur IsNot Nothing Then
+                                    ' The payer, read through CT_NumPayeur, is the debtor.
+                                    ' Without a payer the client from DO_Tiers is used.
+                                    If CT_NumPayeur IsNot Nothing Then
                                         Bill.Debtor.Name = _ComptePayeur.CT_Intitule
                                         Bill.Debtor.Street = _ComptePayeur.CT_Adresse
                                         Bill.Debtor.HouseNo = _ComptePayeur.CT_Complement

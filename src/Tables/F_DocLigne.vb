@@ -1245,9 +1245,9 @@ Public Class F_DocLigne
     Public ReadOnly Property DL_Escompte As Boolean
         Get
             If _IBODocumentVenteLigne IsNot Nothing Then
-                Return _IBODocumentVenteLigne.DL_FactPoids
+                Return _IBODocumentVenteLigne.DL_Escompte
             ElseIf _IBODocumentAchatLigne IsNot Nothing Then
-                Return _IBODocumentAchatLigne.DL_FactPoids
+                Return _IBODocumentAchatLigne.DL_Escompte
             Else
                 Return False
             End If

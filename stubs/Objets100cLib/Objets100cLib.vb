@@ -542,6 +542,7 @@ Namespace Objets100cLib
         Property Ressource As IBIRessource
         Property TxtComplementaire As String
         Property Valorisee As Boolean
+        Property DL_Escompte As Boolean
     End Interface
 
     Public Interface IBODocumentPartLigne3
@@ -1028,7 +1029,6 @@ Namespace Objets100cLib
 
     Public Interface IBOCompteA3
         Inherits IBIPersistObject
-        Property Analyse As IBPAnalyse
         Property Analytique As IBPAnalytique3
         Property CA_Achat As Double
         Property CA_Classement As String
@@ -1282,11 +1282,6 @@ Namespace Objets100cLib
     Public Interface IBPCodeRisque
         Inherits IBIPersistObject
         Property R_Intitule As String
-    End Interface
-
-    Public Interface IBPAnalyse
-        Inherits IBIPersistObject
-        Property A_Intitule As String
     End Interface
 
     Public Interface IBPAnalytique3

@@ -291,6 +291,7 @@ Namespace Global.Sage100c
         Public Property Ressource As IBIRessource Implements IBODocumentLigne3.Ressource
         Public Property TxtComplementaire As String = "" Implements IBODocumentLigne3.TxtComplementaire
         Public Property Valorisee As Boolean Implements IBODocumentLigne3.Valorisee
+        Public Property DL_Escompte As Boolean Implements IBODocumentLigne3.DL_Escompte
     End Class
 
     Partial Public Class BODocumentPartLigne3
@@ -842,7 +843,6 @@ Namespace Global.Sage100c
     Partial Public Class BOCompteA3
         Inherits BIPersistObject
         Implements IBOCompteA3
-        Public Property Analyse As IBPAnalyse Implements IBOCompteA3.Analyse
         Public Property Analytique As IBPAnalytique3 Implements IBOCompteA3.Analytique
         Public Property CA_Achat As Double Implements IBOCompteA3.CA_Achat
         Public Property CA_Classement As String = "" Implements IBOCompteA3.CA_Classement
@@ -1053,12 +1053,6 @@ Namespace Global.Sage100c
         Inherits BIPersistObject
         Implements IBPCodeRisque
         Public Property R_Intitule As String = "" Implements IBPCodeRisque.R_Intitule
-    End Class
-
-    Partial Public Class BPAnalyse
-        Inherits BIPersistObject
-        Implements IBPAnalyse
-        Public Property A_Intitule As String = "" Implements IBPAnalyse.A_Intitule
     End Class
 
     Partial Public Class BPAnalytique3
