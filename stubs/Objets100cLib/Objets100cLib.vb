@@ -855,12 +855,8 @@ Namespace Objets100cLib
         Property Remise As String
     End Interface
 
-    Public Interface IBOTiers3
-        Inherits IBIPersistObject
-    End Interface
-
     Public Interface IBOTiersPart3
-        Inherits IBOTiers3
+        Inherits IBIPersistObject
         Property CT_Num As String
         Property Adresse As IAdresse
         Property BanquePrincipale As IBOTiersBanque3

@@ -635,13 +635,8 @@ Namespace Global.Sage100c
         Public Property Remise As String = "" Implements IBOArticleTarifQteFournisseur3.Remise
     End Class
 
-    Partial Public Class BOTiers3
-        Inherits BIPersistObject
-        Implements IBOTiers3
-    End Class
-
     Partial Public Class BOTiersPart3
-        Inherits BOTiers3
+        Inherits BIPersistObject
         Implements IBOTiersPart3
         Public Property CT_Num As String = "" Implements IBOTiersPart3.CT_Num
         Public Property Adresse As IAdresse = New Adresse Implements IBOTiersPart3.Adresse
