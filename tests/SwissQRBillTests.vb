@@ -1,6 +1,5 @@
 Imports FenvaRio.Sage.ObjetsMetiers
 Imports FenvaRio.Sage.ObjetsMetiers.Tables
-Imports Mono.Data.Sqlite
 Imports Objets100cLib
 Imports Sage100c
 
@@ -31,48 +30,27 @@ Public Class SwissQRBillTests
         Next
         CType(C.Facture.FactoryDocumentEcheance.List(1), BODocumentEcheance3).DR_Equil = True
 
-        Dim SqliteFile As String = Path.Combine(C.Folder, "sage.db")
-        Dim Server As New SqlServer.SqlServerStandIn(0, SqliteFile)
-        Server.Start()
-        Try
-            Using Connection As New SqliteConnection("Data Source=" & SqliteFile)
-                Connection.Open()
-                For Each Row In {New Object() {"QIBAN", "", QrIban, 0}, New Object() {"UBS", Iban, "", 3}, New Object() {"FAUX", "", "CH0000000000000000000", 0}}
-                    Using Command As New SqliteCommand("INSERT INTO F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct) VALUES (@a, @c, @i, @s)", Connection)
-                        Command.Parameters.AddWithValue("@a", Row(0))
-                        Command.Parameters.AddWithValue("@c", Row(1))
-                        Command.Parameters.AddWithValue("@i", Row(2))
-                        Command.Parameters.AddWithValue("@s", Row(3))
-                        Command.ExecuteNonQuery()
-                    End Using
-                Next
-                Using Command As New SqliteCommand("INSERT INTO P_DOSSIER (N_DeviseCompte) VALUES (@n); INSERT INTO P_DEVISE (cbIndice, D_CodeISO) VALUES (@n, @iso), (@n + 1, @other); " &
-                                                   "INSERT INTO F_DOCENTETE (DO_Type, DO_Piece, cbDO_Piece, cbDO_Tiers, cbMarq) VALUES (@t, @p, @p, @tiers, @m)", Connection)
-                    Command.Parameters.AddWithValue("@n", 2)
-                    Command.Parameters.AddWithValue("@iso", "CHF")
-                    Command.Parameters.AddWithValue("@other", "EUR")
-                    Command.Parameters.AddWithValue("@t", 6)
-                    Command.Parameters.AddWithValue("@p", "FA0001")
-                    Command.Parameters.AddWithValue("@tiers", "C001")
-                    Command.Parameters.AddWithValue("@m", 57)
-                    Command.ExecuteNonQuery()
-                End Using
-            End Using
-
-            C.Cial.DatabaseInfo.DatabaseType = DatabaseType.DatabaseTypeSqlServer
-            SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
-            SageDatabase.SetAzureCredentials("127.0.0.1," & Server.Port, "BIJOU", "BIJOU", "sa", "pw")
+        Using S As New SqlCompany(C)
+            S.Insert("", "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "QIBAN", "", QrIban, 0)
+            S.Insert("", "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "UBS", Iban, "", 3)
+            S.Insert("", "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "FAUX", "", "CH0000000000000000000", 0)
+            S.Insert("", "P_DOSSIER", 2)
+            S.Insert("", "P_DEVISE", 2, "CHF")
+            S.Insert("", "P_DEVISE", 3, "EUR")
+            S.Insert("", "F_DOCENTETE (DO_Type, DO_Piece, cbDO_Piece, cbDO_Tiers, cbMarq)", 6, "FA0001", "FA0001", "C001", 57)
+            S.Connect()
             SageDatabase.setSwissQRCodeConfiguration(New SwissQRCodeConfiguration With {
                 .DefaultBankCode = "QIBAN", .DefaultLanguage = "DE",
                 .CustomerBankCodeCustomFieldName = "Banque", .CustomerLanguageCustomFieldName = "Langue",
                 .DocumentUnstructuredMessageCustomFieldName = "Commentaire",
                 .DocumentReferenceQRField = "DO_Piece + DO_Date + cbMarq", .DocumentReferenceRFField = "DO_Piece + DO_Tiers",
                 .DocumentReferenceSaveToFieldName = "RefQR"})
-            Return F_DocEntete.Read(C.Facture).SwissQRBill
-        Finally
-            Server.Stop()
-            SageDatabase.setSwissQRCodeConfiguration(New SwissQRCodeConfiguration)
-        End Try
+            Try
+                Return F_DocEntete.Read(C.Facture).SwissQRBill
+            Finally
+                SageDatabase.setSwissQRCodeConfiguration(New SwissQRCodeConfiguration)
+            End Try
+        End Using
     End Function
 
     ''' <summary>The content of the embedded file: the stream after /Type /EmbeddedFile, /Length bytes.</summary>
