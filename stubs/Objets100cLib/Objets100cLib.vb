@@ -782,38 +782,34 @@ Namespace Objets100cLib
         Property SousTraitance As Boolean
     End Interface
 
-    Public Interface IBOArticleTarifCategorie3
+    Public Interface IBOArticleTarif3
         Inherits IBIPersistObject
         Property Article As IBOArticle3
+        Property Devise As IBPDevise2
+        ReadOnly Property FactoryArticleTarifQte As IBITypeObjectFactory
+        Property GammeRemise As Object
+        Property IsHorsRemise As Boolean
+        Property Prix As Double
+        Property PrixDevise As Double
+        Property Remise As String
+    End Interface
+
+    Public Interface IBOArticleTarifCategorie3
+        Inherits IBOArticleTarif3
         Property Calcul As Boolean
         Property CategorieTarif As IBPCategorieTarif
         Property Coefficient As Double
-        Property Devise As IBPDevise2
-        ReadOnly Property FactoryArticleTarifQte As IBITypeObjectFactory
-        Property GammeRemise As Object
-        Property IsHorsRemise As Boolean
-        Property Prix As Double
-        Property PrixDevise As Double
-        Property Remise As String
     End Interface
 
     Public Interface IBOArticleTarifClient3
-        Inherits IBIPersistObject
-        Property Article As IBOArticle3
+        Inherits IBOArticleTarif3
         Property Calcul As Boolean
         Property Client As IBOClient3
         Property Coefficient As Double
-        Property Devise As IBPDevise2
-        ReadOnly Property FactoryArticleTarifQte As IBITypeObjectFactory
-        Property GammeRemise As Object
-        Property IsHorsRemise As Boolean
-        Property Prix As Double
-        Property PrixDevise As Double
-        Property Remise As String
     End Interface
 
     Public Interface IBOArticleTarifFournisseur3
-        Inherits IBIPersistObject
+        Inherits IBOArticleTarif3
         Property AF_CodeBarre As String
         Property AF_Colisage As Double
         Property AF_ConvDiv As Double
@@ -821,16 +817,8 @@ Namespace Objets100cLib
         Property AF_DelaiAppro As Integer
         Property AF_Garantie As Integer
         Property AF_QteMini As Double
-        Property Article As IBOArticle3
-        Property Devise As IBPDevise2
-        ReadOnly Property FactoryArticleTarifQte As IBITypeObjectFactory
         Property Fournisseur As IBOFournisseur3
-        Property GammeRemise As Object
-        Property IsHorsRemise As Boolean
-        Property Prix As Double
-        Property PrixDevise As Double
         Property Reference As String
-        Property Remise As String
         Property Unite As Object
     End Interface
 

@@ -556,40 +556,37 @@ Namespace Global.Sage100c
         Public Property SousTraitance As Boolean Implements IBOArticleNomenclature3.SousTraitance
     End Class
 
-    Partial Public Class BOArticleTarifCategorie3
+    Partial Public Class BOArticleTarif3
         Inherits BIPersistObject
+        Implements IBOArticleTarif3
+        Public Property Article As IBOArticle3 Implements IBOArticleTarif3.Article
+        Public Property Devise As IBPDevise2 Implements IBOArticleTarif3.Devise
+        Public Property FactoryArticleTarifQte As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOArticleTarif3.FactoryArticleTarifQte
+        Public Property GammeRemise As Object Implements IBOArticleTarif3.GammeRemise
+        Public Property IsHorsRemise As Boolean Implements IBOArticleTarif3.IsHorsRemise
+        Public Property Prix As Double Implements IBOArticleTarif3.Prix
+        Public Property PrixDevise As Double Implements IBOArticleTarif3.PrixDevise
+        Public Property Remise As String = "" Implements IBOArticleTarif3.Remise
+    End Class
+
+    Partial Public Class BOArticleTarifCategorie3
+        Inherits BOArticleTarif3
         Implements IBOArticleTarifCategorie3
-        Public Property Article As IBOArticle3 Implements IBOArticleTarifCategorie3.Article
         Public Property Calcul As Boolean Implements IBOArticleTarifCategorie3.Calcul
         Public Property CategorieTarif As IBPCategorieTarif Implements IBOArticleTarifCategorie3.CategorieTarif
         Public Property Coefficient As Double Implements IBOArticleTarifCategorie3.Coefficient
-        Public Property Devise As IBPDevise2 Implements IBOArticleTarifCategorie3.Devise
-        Public Property FactoryArticleTarifQte As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOArticleTarifCategorie3.FactoryArticleTarifQte
-        Public Property GammeRemise As Object Implements IBOArticleTarifCategorie3.GammeRemise
-        Public Property IsHorsRemise As Boolean Implements IBOArticleTarifCategorie3.IsHorsRemise
-        Public Property Prix As Double Implements IBOArticleTarifCategorie3.Prix
-        Public Property PrixDevise As Double Implements IBOArticleTarifCategorie3.PrixDevise
-        Public Property Remise As String = "" Implements IBOArticleTarifCategorie3.Remise
     End Class
 
     Partial Public Class BOArticleTarifClient3
-        Inherits BIPersistObject
+        Inherits BOArticleTarif3
         Implements IBOArticleTarifClient3
-        Public Property Article As IBOArticle3 Implements IBOArticleTarifClient3.Article
         Public Property Calcul As Boolean Implements IBOArticleTarifClient3.Calcul
         Public Property Client As IBOClient3 Implements IBOArticleTarifClient3.Client
         Public Property Coefficient As Double Implements IBOArticleTarifClient3.Coefficient
-        Public Property Devise As IBPDevise2 Implements IBOArticleTarifClient3.Devise
-        Public Property FactoryArticleTarifQte As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOArticleTarifClient3.FactoryArticleTarifQte
-        Public Property GammeRemise As Object Implements IBOArticleTarifClient3.GammeRemise
-        Public Property IsHorsRemise As Boolean Implements IBOArticleTarifClient3.IsHorsRemise
-        Public Property Prix As Double Implements IBOArticleTarifClient3.Prix
-        Public Property PrixDevise As Double Implements IBOArticleTarifClient3.PrixDevise
-        Public Property Remise As String = "" Implements IBOArticleTarifClient3.Remise
     End Class
 
     Partial Public Class BOArticleTarifFournisseur3
-        Inherits BIPersistObject
+        Inherits BOArticleTarif3
         Implements IBOArticleTarifFournisseur3
         Public Property AF_CodeBarre As String = "" Implements IBOArticleTarifFournisseur3.AF_CodeBarre
         Public Property AF_Colisage As Double Implements IBOArticleTarifFournisseur3.AF_Colisage
@@ -598,16 +595,8 @@ Namespace Global.Sage100c
         Public Property AF_DelaiAppro As Integer Implements IBOArticleTarifFournisseur3.AF_DelaiAppro
         Public Property AF_Garantie As Integer Implements IBOArticleTarifFournisseur3.AF_Garantie
         Public Property AF_QteMini As Double Implements IBOArticleTarifFournisseur3.AF_QteMini
-        Public Property Article As IBOArticle3 Implements IBOArticleTarifFournisseur3.Article
-        Public Property Devise As IBPDevise2 Implements IBOArticleTarifFournisseur3.Devise
-        Public Property FactoryArticleTarifQte As IBITypeObjectFactory = New BITypeObjectFactory Implements IBOArticleTarifFournisseur3.FactoryArticleTarifQte
         Public Property Fournisseur As IBOFournisseur3 Implements IBOArticleTarifFournisseur3.Fournisseur
-        Public Property GammeRemise As Object Implements IBOArticleTarifFournisseur3.GammeRemise
-        Public Property IsHorsRemise As Boolean Implements IBOArticleTarifFournisseur3.IsHorsRemise
-        Public Property Prix As Double Implements IBOArticleTarifFournisseur3.Prix
-        Public Property PrixDevise As Double Implements IBOArticleTarifFournisseur3.PrixDevise
         Public Property Reference As String = "" Implements IBOArticleTarifFournisseur3.Reference
-        Public Property Remise As String = "" Implements IBOArticleTarifFournisseur3.Remise
         Public Property Unite As Object Implements IBOArticleTarifFournisseur3.Unite
     End Class
 
