@@ -3,10 +3,12 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-# Mono (with mkbundle), libgdiplus and libsqlite3 come from Debian when missing.
-if ! command -v mono >/dev/null || ! command -v mkbundle >/dev/null || ! ldconfig -p | grep libgdiplus >/dev/null || ! ldconfig -p | grep libsqlite3 >/dev/null; then
+# Windows authentication to the stand-in SQL Server: NTLM through GSSAPI, as the stand-in's user.
+export NTLM_USER_FILE="$PWD/stubs/SqlServer/windows-user.txt"
+# Mono (with mkbundle), libgdiplus, libsqlite3 and gss-ntlmssp come from Debian when missing.
+if ! command -v mono >/dev/null || ! command -v mkbundle >/dev/null || ! ldconfig -p | grep libgdiplus >/dev/null || ! ldconfig -p | grep libsqlite3 >/dev/null || ! dpkg -s gss-ntlmssp >/dev/null 2>&1; then
   apt-get update
-  DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete libgdiplus libsqlite3-0
+  DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete libgdiplus libsqlite3-0 gss-ntlmssp
 fi
 dotnet build tests/Tests.vbproj -nologo -v q
 RUNNER="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"

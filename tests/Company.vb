@@ -79,7 +79,7 @@ Public Class Company
         CType(Document.FactoryDocumentEcheance, BITypeObjectFactory).Add(New BODocumentEcheance3 With {.DR_Date = #4/15/2024#, .DR_Montant = 242 * Sign, .DR_Pourcent = 100, .DocumentPart = Document,
             .Reglement = New BPReglement3 With {.R_Intitule = "Virement", .R_Type = ReglementType.ReglementTypeAucun}})
         CType(Document.FactoryDocumentAcompte, BITypeObjectFactory).Add(New BODocumentAcompte3 With {.DR_Date = #3/10/2024#, .DR_Libelle = "Acompte", .DR_Montant = 42, .DocumentPart = Document,
-            .Reglement = New BPReglement3 With {.R_Intitule = "Chèque", .R_Type = ReglementType.ReglementTypeCheque}})
+            .Reglement = New BPReglement3 With {.R_Intitule = "Chèque", .R_Type = ReglementType.ReglementTypeCheque, .JournalClient = New BOJournal3 With {.JO_Intitule = "Banque"}}})
         CType(Cial.FactoryDocumentVente, BITypeObjectFactory).Add(Document)
         Return Document
     End Function

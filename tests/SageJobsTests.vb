@@ -86,6 +86,7 @@ Public Class DocumentTests
             Assert.Equal(242.0, Document.Valorisation.TotalTTC)
             Assert.Equal(242.0, Document.Echeances.Echeance01.DR_Montant)
             Assert.Equal(42.0, Document.Acomptes.Acompte01.DR_Montant)
+            Assert.Equal("Banque", Document.Acomptes.Acompte01.JournalClient)
             Assert.Equal("Livraison urgente", Document.InformationsLibres.InfoLibre01)
             Assert.Equal("Bijou SA", Document.Dossier.D_RaisonSoc)
             Assert.Empty(Document.Medias)

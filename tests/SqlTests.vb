@@ -43,9 +43,16 @@ Friend Class SqlCompany
     End Sub
 
     Public Sub Connect(Optional CompanyName As String = "BIJOU")
-        _Company.Cial.DatabaseInfo.DatabaseType = DatabaseType.DatabaseTypeSqlServer
-        SageDatabase.Init(CType(_Company.Cial, BSCIALApplication100c))
+        Init()
         Credentials(CompanyName)
+    End Sub
+
+    ''' <summary>The company's database on this server, opened by Init alone (Windows authentication).</summary>
+    Public Sub Init()
+        _Company.Cial.DatabaseInfo.DatabaseType = DatabaseType.DatabaseTypeSqlServer
+        _Company.Cial.DatabaseInfo.DatabaseName = "BIJOU"
+        _Company.Cial.DatabaseInfo.ServerName = "127.0.0.1," & _Server.Port
+        SageDatabase.Init(CType(_Company.Cial, BSCIALApplication100c))
     End Sub
 
     Public Sub Credentials(CompanyName As String)
@@ -174,6 +181,18 @@ Public Class SqlTablesTests
             Dim FromLine = F_DocEntete.Read(CType(C.Facture.FactoryDocumentLigne.List(1), IBODocumentLigne3))
             Assert.Equal("BL0007", FromLine.DO_PieceOrig)
             Assert.Equal("Caisse boutique", FromLine.CA_No.CA_Intitule)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompanyOpenedByInitAloneReadsTheDocumentWithWindowsAuthentication()
+        Using C As New Company, S As New SqlCompany(C)
+            S.Insert("", "F_CAISSE (CA_No, CA_Intitule)", 1, "Caisse boutique")
+            S.Insert("", "F_DOCENTETE", 6, "FA0001", "FA0001", "C001", "BL0007", "FF-12", "2024-03-20T00:00:00", 1, 0, 57)
+            S.Init()
+            Dim Document = F_DocEntete.Read(C.Facture)
+            Assert.Equal("BL0007", Document.DO_PieceOrig)
+            Assert.Equal("Caisse boutique", Document.CA_No.CA_Intitule)
         End Using
     End Sub
 

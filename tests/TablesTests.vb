@@ -49,10 +49,17 @@ Public Class ArticleTests
     <Fact>
     Public Sub ArticleWithAllDataListsItsDocumentLines()
         Using C As New Company
+            Dim Lines = CType(C.Cial.FactoryDocumentLigne, BITypeObjectFactory)
+            Dim Mouvement As New BODocumentStock3 With {.DO_Piece = "ME0001", .DO_Type = DocumentType.DocumentTypeStockMouvIn, .DO_Date = #3/1/2024#, .Souche = C.Facture.Souche}
+            Lines.Add(New BODocumentStockLigne3 With {.Article = C.Article2, .DL_Qte = 3, .Document = Mouvement})
+            Lines.Add(New BODocumentInterneLigne3 With {.Article = C.Article2, .DL_Qte = 1, .Document = New BODocumentPart3 With {.DO_Piece = "IN0001", .DO_Type = DocumentType.DocumentTypeInterne1, .DO_Date = #3/2/2024#, .Souche = C.Facture.Souche}})
+            Lines.Add(New BODocumentStockLigne3 With {.Article = C.Article1, .DL_Qte = 9, .Document = Mouvement})
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
             Dim Article = F_Article.Read(C.Article2, True)
             Assert.Equal({"FA0001"}, Article.Lignes.Select(Function(l) l.DO_Piece))
             Assert.Empty(Article.LignesAchats)
+            Assert.Equal({"ME0001"}, Article.LignesStocks.Select(Function(l) l.DO_Piece))
+            Assert.Equal({"IN0001"}, Article.LignesInternes.Select(Function(l) l.DO_Piece))
         End Using
     End Sub
 
@@ -88,7 +95,9 @@ Public Class AccountTests
             Dim Fournisseur As New BOFournisseur3 With {.CT_Num = "F001", .CT_Intitule = "Orfèvre SA", .Solde = -500}
             Dim Commande As New BODocumentAchat3 With {.DO_Piece = "CF0001", .DO_Type = DocumentType.DocumentTypeAchatCommandeConf, .Fournisseur = Fournisseur,
                 .Souche = New BISouche With {.Intitule = "N° Pièce"}, .DO_Date = #2/1/2024#, .DO_Contact = "Lefèvre"}
-            CType(Commande.FactoryDocumentLigne, BITypeObjectFactory).Add(New BODocumentAchatLigne3 With {.Article = C.Article1, .DL_Design = "Bague or", .DL_Qte = 5, .Document = Commande, .Stream = C.Cial})
+            Commande.DO_Coord(2) = "Livrer à l'atelier"
+            CType(Commande.FactoryDocumentLigne, BITypeObjectFactory).Add(New BODocumentAchatLigne3 With {.Article = C.Article1, .DL_Design = "Bague or", .DL_Qte = 5, .Document = Commande, .Stream = C.Cial, .Remise = New Remise2 With {.Text = "10%"}})
+            CType(Commande.FactoryDocumentLigne, BITypeObjectFactory).Add(New BODocumentAchatLigne3 With {.Article = C.Article2, .DL_Design = "Collier argent", .DL_Qte = 1, .Document = Commande, .Stream = C.Cial})
             CType(C.Cial.FactoryDocumentAchat, BITypeObjectFactory).Add(Commande)
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
             Dim Compte = F_CompteT_Fournisseur.Read(Fournisseur, True)
@@ -97,7 +106,9 @@ Public Class AccountTests
             Dim Document = F_DocEntete.Read(Commande)
             Assert.Equal("Bon de commande fournisseur", Document.Type)
             Assert.Equal("Lefèvre", Document.DO_Contact.CT_Nom)
-            Assert.Equal({"BAGUE"}, Document.Lignes.Select(Function(l) l.ReferenceArticle))
+            Assert.Equal("Livrer à l'atelier", Document.DO_Coord02)
+            Assert.Equal({"BAGUE", "COLLIER"}, Document.Lignes.Select(Function(l) l.ReferenceArticle))
+            Assert.Equal({"10%", ""}, Document.Lignes.Select(Function(l) l.Valorisation.Remise))
         End Using
     End Sub
 

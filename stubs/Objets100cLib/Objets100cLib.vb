@@ -1119,6 +1119,7 @@ Namespace Objets100cLib
 
     Public Interface IBOJournal3
         Inherits IBIPersistObject
+        Property JO_Intitule As String
     End Interface
 
     Public Interface IBOModeleReglement

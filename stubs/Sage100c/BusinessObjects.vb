@@ -85,8 +85,15 @@ Namespace Global.Sage100c
         Public Property Telephone As String = "" Implements ITelecom.Telephone
     End Class
 
+    ''' <summary>
+    ''' A discount shows as the text its creator sets.
+    ''' </summary>
     Partial Public Class Remise2
         Implements IRemise2
+        Public Property Text As String = ""
+        Public Overrides Function ToString() As String
+            Return Text
+        End Function
     End Class
 
     Partial Public Class TarifVente2
@@ -957,6 +964,7 @@ Namespace Global.Sage100c
     Partial Public Class BOJournal3
         Inherits BIPersistObject
         Implements IBOJournal3
+        Public Property JO_Intitule As String = "" Implements IBOJournal3.JO_Intitule
     End Class
 
     Partial Public Class BOModeleReglement
@@ -1207,7 +1215,7 @@ Namespace Global.Sage100c
         Public Property IsTotalisatrice As Boolean Implements IBODocumentAchatLigne3.IsTotalisatrice
         Public Property DL_QteBC As Double Implements IBODocumentAchatLigne3.DL_QteBC
         Public Property DL_QteBL As Double Implements IBODocumentAchatLigne3.DL_QteBL
-        Public Property Remise As IRemise2 Implements IBODocumentAchatLigne3.Remise
+        Public Property Remise As IRemise2 = New Remise2 Implements IBODocumentAchatLigne3.Remise
         Public Property DL_PUBC As Double Implements IBODocumentAchatLigne3.DL_PUBC
         Public Property AF_RefFourniss As String = "" Implements IBODocumentAchatLigne3.AF_RefFourniss
         Public Property DL_TypePL As DocumentLigneProvenanceType Implements IBODocumentAchatLigne3.DL_TypePL
@@ -1261,13 +1269,12 @@ Namespace Global.Sage100c
         Public Property Expedition As IBPExpedition3 Implements IBODocumentAchat3.Expedition
         Public Property DO_TxEscompte As Double Implements IBODocumentAchat3.DO_TxEscompte
         Public Property DO_Reliquat As Boolean Implements IBODocumentAchat3.DO_Reliquat
-        Private ReadOnly _DO_Coord As New Dictionary(Of Short, String)
         Public Property DO_Coord(ByVal sElt As Short) As String Implements IBODocumentAchat3.DO_Coord
             Get
-                Return If(_DO_Coord.ContainsKey(sElt), _DO_Coord(sElt), Nothing)
+                Return Coord(sElt)
             End Get
             Set(value As String)
-                _DO_Coord(sElt) = value
+                Coord(sElt) = value
             End Set
         End Property
         Public Property DO_DateLivr As Date Implements IBODocumentAchat3.DO_DateLivr

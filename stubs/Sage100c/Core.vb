@@ -264,7 +264,8 @@ Namespace Global.Sage100c
     End Class
 
     ''' <summary>
-    ''' The lines of a document; an application's one searches the lines of all its documents.
+    ''' The lines of a document; an application's one searches its own lines (stock and internal
+    ''' documents) and the lines of all its sales and purchase documents.
     ''' </summary>
     Public Class BODocumentLigneFactory
         Inherits BITypeObjectFactory
@@ -283,8 +284,8 @@ Namespace Global.Sage100c
         Public Function QueryArticle(ByVal pArticle As IBOArticle3, ByVal dDateDe As Date, ByVal dDateA As Date, ByVal TypeDe As DocumentType, ByVal TypeA As DocumentType) As IBICollection Implements IBODocumentLigneFactory.QueryArticle
             Dim Lines As IEnumerable(Of IBODocumentLigne3) = CType(List, BICollection).Items.OfType(Of IBODocumentLigne3)
             If _Application IsNot Nothing Then
-                Lines = _Application.FactoryDocumentVente.List.Cast(Of IBODocument3).Concat(_Application.FactoryDocumentAchat.List.Cast(Of IBODocument3)) _
-                    .SelectMany(Function(d) d.FactoryDocumentLigne.List.Cast(Of IBODocumentLigne3))
+                Lines = Lines.Concat(_Application.FactoryDocumentVente.List.Cast(Of IBODocument3).Concat(_Application.FactoryDocumentAchat.List.Cast(Of IBODocument3)) _
+                    .SelectMany(Function(d) d.FactoryDocumentLigne.List.Cast(Of IBODocumentLigne3)))
             End If
             Return New BICollection(Lines.Where(Function(l) l.Article Is pArticle AndAlso l.Document IsNot Nothing _
                 AndAlso l.Document.DO_Date >= dDateDe AndAlso l.Document.DO_Date <= dDateA _

@@ -283,14 +283,15 @@ Namespace Codecrete.SwissQRBill.Generator
             ' Separation lines: above the slip and between receipt and payment part.
             c.AppendLine($"0.5 w {P(0)} {P(105 * MM)} m {P(595)} {P(105 * MM)} l S {P(62 * MM)} 0 m {P(62 * MM)} {P(105 * MM)} l S")
 
-            ' QR code, 46 x 46 mm, one filled rectangle per dark module (quiet zone included in the matrix).
+            ' QR code, 46 x 46 mm without its quiet zone (the matrix's 4 blank modules a side lie
+            ' outside it), one filled rectangle per dark module.
             Dim n As Integer = matrix.Count
-            Dim unit As Double = 46 * MM / n
+            Dim unit As Double = 46 * MM / (n - 8)
             Dim x0 As Double = 67 * MM, y0 As Double = (105 - 17 - 46) * MM
             c.AppendLine("0 g")
             For r As Integer = 0 To n - 1
                 For col As Integer = 0 To n - 1
-                    If matrix(r)(col) Then c.AppendLine($"{P(x0 + col * unit)} {P(y0 + (n - 1 - r) * unit)} {P(unit)} {P(unit)} re f")
+                    If matrix(r)(col) Then c.AppendLine($"{P(x0 + (col - 4) * unit)} {P(y0 + (n - 5 - r) * unit)} {P(unit)} {P(unit)} re f")
                 Next
             Next
             ' Swiss cross in the centre (7 x 7 mm): black square, white border, white cross.
