@@ -75,6 +75,7 @@ Public Class DocumentTests
     <Fact>
     Public Sub SalesInvoiceReadsHeaderLinesValuationAndContact()
         Using C As New Company
+            CType(C.Facture.FactoryDocumentLigne.List(1), BODocumentVenteLigne3).DL_Escompte = True
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
             Dim Document = F_DocEntete.Read(C.Facture)
             Assert.Equal("FA0001", Document.DO_Piece)
@@ -83,10 +84,14 @@ Public Class DocumentTests
             Assert.Equal({"BAGUE", "COLLIER", ""}, Document.Lignes.Select(Function(l) l.ReferenceArticle))
             Assert.Equal({1, 2, 3}, Document.Lignes.Select(Function(l) l.OrdreDeSaisie))
             Assert.Equal(100.0, Document.Lignes(1).DL_MontantHT)
+            Assert.True(Document.Lignes(0).DL_Escompte)
+            Assert.False(Document.Lignes(1).DL_Escompte)
             Assert.Equal(242.0, Document.Valorisation.TotalTTC)
             Assert.Equal(242.0, Document.Echeances.Echeance01.DR_Montant)
             Assert.Equal(42.0, Document.Acomptes.Acompte01.DR_Montant)
             Assert.Equal("Banque", Document.Acomptes.Acompte01.JournalClient)
+            ' Without a document the grid still reads the slots.
+            Assert.Null(New OMObjects.Acomptes(CType(Nothing, IBODocumentVente3)).Acompte01)
             Assert.Equal("Livraison urgente", Document.InformationsLibres.InfoLibre01)
             Assert.Equal("Bijou SA", Document.Dossier.D_RaisonSoc)
             Assert.Empty(Document.Medias)
@@ -96,10 +101,14 @@ Public Class DocumentTests
     <Fact>
     Public Sub TaxBaseTotalsLeaveOutANonVatTax()
         Using C As New Company
+            CType(C.Facture.FactoryDocumentLigne.List(3), BODocumentVenteLigne3).Valorisation = Nothing
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
-            Dim Valorisation = F_DocEntete.Read(C.Facture).Valorisation
+            Dim Document = F_DocEntete.Read(C.Facture)
+            Dim Valorisation = Document.Valorisation
             Assert.Equal(200.0, Valorisation.TotalTaxesBaseCalcul)
             Assert.Equal(40.0, Valorisation.TotalTaxesBaseMontant)
+            ' A line without valuation has no tax of any type.
+            Assert.Equal(0.0, Document.Lignes(2).Valorisation.GetTaxeMontantByType(TaxeType.TaxeTypeTVADebit))
         End Using
     End Sub
 

@@ -296,6 +296,7 @@ Public Class SqlSchemaTests
             Assert.Equal("Saisie s1", Documents.DocumentStatutOMToIntitule(DocumentType.DocumentTypeVenteFacture, DocumentStatutType.DocumentStatutTypeSaisie))
             Assert.Equal(60.0, F_CompteT_Client.Read(C.Client, False).SoldeComptable)
             Assert.Equal(#7/15/2024#, F_CompteT_Client.Read(C.Client, False).DernierReglement)
+            Assert.Equal(#7/3/2024#, F_CompteT_Client.Read(C.Client, False).DerniereFacture)
 
             For Each Name In {"Atelier", "Inconnue"}
                 S.Connect(Name)

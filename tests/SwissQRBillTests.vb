@@ -17,9 +17,9 @@ Public Class SwissQRBillTests
     ''' Gives the dossier and the customer an address in "Suisse" (the customer's written in other
     ''' case), puts the bank rows, the accounting currency and the invoice's cbMarq (57) into the
     ''' stand-in SQL Server, configures the bill and reads it. The customer's free fields come from
-    ''' Fields.
+    ''' Fields. With a Schema, the rows go into that schema of company "Bijou d'Or".
     ''' </summary>
-    Private Shared Function MakeBill(C As Company, Fields As Dictionary(Of String, String)) As Byte()
+    Private Shared Function MakeBill(C As Company, Fields As Dictionary(Of String, String), Optional Schema As String = "", Optional IgnoreValorisation As Boolean = False) As Byte()
         Dim Dossier = CType(C.Cpta.FactoryDossier.List(1), BPDossier2)
         Dossier.Adresse = New Adresse With {.Adresse = "Rue du Rhône", .Complement = "12", .CodePostal = "1204", .Ville = "Genève", .Pays = "Suisse"}
         CType(C.Cpta.FactoryPays, BITypeObjectFactory).Add(New BOPays With {.Intitule = "France", .CodeISO2 = "FR"})
@@ -31,14 +31,18 @@ Public Class SwissQRBillTests
         CType(C.Facture.FactoryDocumentEcheance.List(1), BODocumentEcheance3).DR_Equil = True
 
         Using S As New SqlCompany(C)
-            S.Insert("", "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "QIBAN", "", QrIban, 0)
-            S.Insert("", "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "UBS", Iban, "", 3)
-            S.Insert("", "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "FAUX", "", "CH0000000000000000000", 0)
-            S.Insert("", "P_DOSSIER", 2)
-            S.Insert("", "P_DEVISE", 2, "CHF")
-            S.Insert("", "P_DEVISE", 3, "EUR")
-            S.Insert("", "F_DOCENTETE (DO_Type, DO_Piece, cbDO_Piece, cbDO_Tiers, cbMarq)", 6, "FA0001", "FA0001", "C001", 57)
-            S.Connect()
+            If Schema <> "" Then
+                S.Insert("cbase", "companies", "Bijou d'Or", Schema)
+                S.Connect()
+            End If
+            S.Insert(Schema, "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "QIBAN", "", QrIban, 0)
+            S.Insert(Schema, "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "UBS", Iban, "", 3)
+            S.Insert(Schema, "F_EBANQUE (EB_Abrege, EB_Compte, EB_IBAN, EB_Struct)", "FAUX", "", "CH0000000000000000000", 0)
+            S.Insert(Schema, "P_DOSSIER", 2)
+            S.Insert(Schema, "P_DEVISE", 2, "CHF")
+            S.Insert(Schema, "P_DEVISE", 3, "EUR")
+            S.Insert(Schema, "F_DOCENTETE (DO_Type, DO_Piece, cbDO_Piece, cbDO_Tiers, cbMarq)", 6, "FA0001", "FA0001", "C001", 57)
+            S.Connect(If(Schema = "", "BIJOU", "Bijou d'Or"))
             SageDatabase.setSwissQRCodeConfiguration(New SwissQRCodeConfiguration With {
                 .DefaultBankCode = "QIBAN", .DefaultLanguage = "DE",
                 .CustomerBankCodeCustomFieldName = "Banque", .CustomerLanguageCustomFieldName = "Langue",
@@ -46,7 +50,7 @@ Public Class SwissQRBillTests
                 .DocumentReferenceQRField = "DO_Piece + DO_Date + cbMarq", .DocumentReferenceRFField = "DO_Piece + DO_Tiers",
                 .DocumentReferenceSaveToFieldName = "RefQR"})
             Try
-                Return F_DocEntete.Read(C.Facture).SwissQRBill
+                Return F_DocEntete.Read(C.Facture, IgnoreValorisation).SwissQRBill
             Finally
                 SageDatabase.setSwissQRCodeConfiguration(New SwissQRCodeConfiguration)
             End Try
@@ -85,16 +89,22 @@ Public Class SwissQRBillTests
             Assert.Contains("(Zahlteil)", Text.Encoding.GetEncoding("ISO-8859-1").GetString(Pdf))
             Assert.Equal(Reference, C.Facture.InfoLibre("RefQR"))
         End Using
+        ' A company whose tables stand in a schema reads its bank, dossier and currency there.
+        Using C As New Company
+            Assert.Contains(Lines(QrIban, Creditor, "242.00", "CHF"), Payload(MakeBill(C, New Dictionary(Of String, String), "s1")))
+        End Using
     End Sub
 
     <Fact>
     Public Sub CustomerBankWithOrdinaryIbanGetsCreditorReference()
         Using C As New Company
             C.Facture.Devise = New BPDevise2 With {.D_CodeISO = "EUR"}
+            ' The paying third party is the debtor.
+            C.Facture.TiersPayeur = New BOClient3 With {.CT_Num = "C900", .CT_Intitule = "Durand Holding", .Adresse = New Adresse With {.Adresse = "Place Neuve", .Complement = "1", .CodePostal = "1204", .Ville = "Genève", .Pays = "Suisse"}}
             Dim Pdf As Byte() = MakeBill(C, New Dictionary(Of String, String) From {{"Banque", "UBS"}, {"Langue", "IT"}})
             ' RF + ISO 11649 check digits of FA0001C001 (piece and customer).
             Const Reference As String = "RF96FA0001C001"
-            Assert.Equal(Lines("SPC", "0200", "1", Iban, Creditor, "242.00", "EUR", Debtor, "SCOR", Reference, "Livraison urgente", "EPD", Swico), Payload(Pdf))
+            Assert.Equal(Lines("SPC", "0200", "1", Iban, Creditor, "242.00", "EUR", Lines("S", "Durand Holding", "Place Neuve", "1", "1204", "Genève", "CH"), "SCOR", Reference, "Livraison urgente", "EPD", Swico), Payload(Pdf))
             Assert.Contains("(Sezione pagamento)", Text.Encoding.GetEncoding("ISO-8859-1").GetString(Pdf))
             Assert.Equal(Reference, C.Facture.InfoLibre("RefQR"))
         End Using
@@ -106,6 +116,10 @@ Public Class SwissQRBillTests
             Dim Picture As Byte() = MakeBill(C, New Dictionary(Of String, String) From {{"Banque", "FAUX"}})
             Assert.Equal(New Byte() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA}, Picture.Take(8).ToArray())
             Assert.Throws(Of KeyNotFoundException)(Function() C.Facture.InfoLibre("RefQR"))
+        End Using
+        ' A header read without its valuation has no amount to bill.
+        Using C As New Company
+            Assert.Equal(New Byte() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA}, MakeBill(C, New Dictionary(Of String, String), IgnoreValorisation:=True).Take(8).ToArray())
         End Using
     End Sub
 

@@ -55,6 +55,8 @@ Public Class ArticleTests
             Lines.Add(New BODocumentInterneLigne3 With {.Article = C.Article2, .DL_Qte = 1, .Document = New BODocumentPart3 With {.DO_Piece = "IN0001", .DO_Type = DocumentType.DocumentTypeInterne1, .DO_Date = #3/2/2024#, .Souche = C.Facture.Souche}})
             Lines.Add(New BODocumentStockLigne3 With {.Article = C.Article1, .DL_Qte = 9, .Document = Mouvement})
             SageDatabase.Init(CType(C.Cial, BSCIALApplication100c))
+            ' A first read without the lines does not keep a later read with them from loading them.
+            Assert.Null(F_Article.Read(C.Article2, False).Lignes)
             Dim Article = F_Article.Read(C.Article2, True)
             Assert.Equal({"FA0001"}, Article.Lignes.Select(Function(l) l.DO_Piece))
             Assert.Empty(Article.LignesAchats)
@@ -151,6 +153,7 @@ Public Class OtherTablesTests
             Assert.Equal("A1", Stock.DP_NoPrincipal.DP_No)
             Assert.Same(F_Collaborateur.Read(C.Collaborateur), F_Collaborateur.Read(C.Collaborateur))
             Assert.Equal("Martin", F_Collaborateur.Read(C.Collaborateur).CO_Nom)
+            Assert.Equal("M2", F_Collaborateur.Read(New BOCollaborateur With {.Nom = "Martin", .Prenom = "Paul", .Matricule = "M2"}).CO_Matricule)
             Assert.Equal("Salon", F_CompteA.Read(CompteA).CA_Intitule)
             Assert.Equal("Affaires", F_CompteA.Read(CompteA).A_Intitule)
             Assert.Equal("Achat", F_CompteA.Read(CompteA).Domaine)

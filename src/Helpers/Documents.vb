@@ -290,7 +290,7 @@ Namespace Helpers
                 ' Every part of the statement comes from fixed literals or an integer, none from
                 ' caller text.
                 sqlString = String.Format("SELECT {0} FROM {1}{2} WHERE cbindice = {3}", sqlField, ModuleMain.SageSQL.GetSchema, sqlTable, sqlIndiceTypeField)
-                sqlResultString = ModuleMain.SageSQL.GetValue(sqlString, "", False)
+                If sqlTable <> "" Then sqlResultString = ModuleMain.SageSQL.GetValue(sqlString, "", False)
 
                 ' Only a non-empty database label is returned. An empty one falls through to the
                 ' resource labels below.

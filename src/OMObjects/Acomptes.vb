@@ -7,7 +7,7 @@ Namespace OMObjects
     ''' </summary>
     Public Class Acomptes
         ''' <summary>
-        ''' Stays Nothing when the constructor receives Nothing. Every getter reads Count from it.
+        ''' Stays Nothing when the constructor receives Nothing. Every getter then returns Nothing.
         ''' </summary>
         Private _Acomptes As Objets100cLib.IBICollection = Nothing
 
@@ -55,7 +55,7 @@ Namespace OMObjects
                 If _Acompte01 Is Nothing Then
                     ' Indexes start at 1, so slot N exists only when Count is at least N. With
                     ' Count = 3, slots 01 to 03 fill and 04 to 10 return Nothing.
-                    If _Acomptes.Count >= &H1 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H1 Then
                         _Acompte01 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H1), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -69,7 +69,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte02() As OMObjects.DocumentAcompte
             Get
                 If _Acompte02 Is Nothing Then
-                    If _Acomptes.Count >= &H2 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H2 Then
                         _Acompte02 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H2), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -81,7 +81,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte03() As OMObjects.DocumentAcompte
             Get
                 If _Acompte03 Is Nothing Then
-                    If _Acomptes.Count >= &H3 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H3 Then
                         _Acompte03 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H3), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -93,7 +93,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte04() As OMObjects.DocumentAcompte
             Get
                 If _Acompte04 Is Nothing Then
-                    If _Acomptes.Count >= &H4 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H4 Then
                         _Acompte04 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H4), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -105,7 +105,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte05() As OMObjects.DocumentAcompte
             Get
                 If _Acompte05 Is Nothing Then
-                    If _Acomptes.Count >= &H5 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H5 Then
                         _Acompte05 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H5), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -117,7 +117,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte06() As OMObjects.DocumentAcompte
             Get
                 If _Acompte06 Is Nothing Then
-                    If _Acomptes.Count >= &H6 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H6 Then
                         _Acompte06 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H6), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -129,7 +129,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte07() As OMObjects.DocumentAcompte
             Get
                 If _Acompte07 Is Nothing Then
-                    If _Acomptes.Count >= &H7 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H7 Then
                         _Acompte07 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H7), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -141,7 +141,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte08() As OMObjects.DocumentAcompte
             Get
                 If _Acompte08 Is Nothing Then
-                    If _Acomptes.Count >= &H8 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H8 Then
                         _Acompte08 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H8), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -153,7 +153,7 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte09() As OMObjects.DocumentAcompte
             Get
                 If _Acompte09 Is Nothing Then
-                    If _Acomptes.Count >= &H9 Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H9 Then
                         _Acompte09 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H9), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
@@ -167,7 +167,7 @@ Namespace OMObjects
                 If _Acompte10 Is Nothing Then
                     ' &HA is 10, the last slot, read only when there are at least ten down
                     ' payments.
-                    If _Acomptes.Count >= &HA Then
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &HA Then
                         _Acompte10 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&HA), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If

@@ -607,12 +607,13 @@ Public Class DocLigneValorisation
 
     ''' <summary>
     ''' Sums the valuation taxes whose tax record, read by code through CPTAApplication.FactoryTaxe,
-    ''' has the given TA_Type. Codes that are not found are skipped, and with CPTAApplication
-    ''' Nothing the sum is 0. Unlike the getters, the result is neither rounded nor made absolute.
-    ''' Each tax costs an ExistCode call and a ReadCode call.
+    ''' has the given TA_Type. Codes that are not found are skipped, and without a valuation or
+    ''' with CPTAApplication Nothing the sum is 0. Unlike the getters, the result is neither
+    ''' rounded nor made absolute. Each tax costs an ExistCode call and a ReadCode call.
     ''' </summary>
     Public Function GetTaxeMontantByType(ByVal TA_Type As Integer) As Double
         Dim MontantTaxes As Double = 0
+        If _IDocLigneValorisation Is Nothing Then Return MontantTaxes
         For Each taxe As IDocValoTaxe In _IDocLigneValorisation.Taxes
             If CPTAApplication IsNot Nothing Then
                 If CPTAApplication.FactoryTaxe.ExistCode(taxe.Code) Then
@@ -630,6 +631,7 @@ Public Class DocLigneValorisation
     ''' </summary>
     Public Function GetTaxeMontantDevByType(ByVal TA_Type As Integer) As Double
         Dim MontantTaxes As Double = 0
+        If _IDocLigneValorisation Is Nothing Then Return MontantTaxes
         For Each taxe As IDocValoTaxe In _IDocLigneValorisation.Taxes
             If CPTAApplication IsNot Nothing Then
                 If CPTAApplication.FactoryTaxe.ExistCode(taxe.Code) Then
@@ -647,6 +649,7 @@ Public Class DocLigneValorisation
     ''' </summary>
     Public Function GetTaxeBaseCalculByType(ByVal TA_Type As Integer) As Double
         Dim BaseTaxes As Double = 0
+        If _IDocLigneValorisation Is Nothing Then Return BaseTaxes
         For Each taxe As IDocValoTaxe In _IDocLigneValorisation.Taxes
             If CPTAApplication IsNot Nothing Then
                 If CPTAApplication.FactoryTaxe.ExistCode(taxe.Code) Then
@@ -664,6 +667,7 @@ Public Class DocLigneValorisation
     ''' </summary>
     Public Function GetTaxeBaseCalculDevByType(ByVal TA_Type As Integer) As Double
         Dim BaseTaxes As Double = 0
+        If _IDocLigneValorisation Is Nothing Then Return BaseTaxes
         For Each taxe As IDocValoTaxe In _IDocLigneValorisation.Taxes
             If CPTAApplication IsNot Nothing Then
                 If CPTAApplication.FactoryTaxe.ExistCode(taxe.Code) Then

@@ -27,9 +27,8 @@ Namespace Tables
 		End Sub
 
 		''' <summary>
-		''' Returns the cached article for this reference, or builds and caches one. LoadAllData
-		''' only matters on the first call for a reference. A later call with True gets the cached
-		''' instance unchanged, and its line lists stay Nothing unless ChargeLignes is called on it.
+		''' Returns the cached article for this reference, or builds and caches one. A later call
+		''' with LoadAllData True loads the line lists of a cached instance that has none.
 		''' </summary>
 		Public Shared Function Read(IBOArticle As Objets100cLib.IBOArticle3, LoadAllData As Boolean) As F_Article
 
@@ -42,6 +41,8 @@ Namespace Tables
 				Dim Article As New F_Article(IBOArticle, LoadAllData)
 				' Ajout dans cache
 				_Cache.Add(IBOArticle.AR_Ref, Article)
+			ElseIf LoadAllData AndAlso _Cache(IBOArticle.AR_Ref).Lignes Is Nothing Then
+				_Cache(IBOArticle.AR_Ref).ChargeLignes()
 			End If
 			' The cached instance is returned, not the one built in this call, so both branches
 			' give the same object.

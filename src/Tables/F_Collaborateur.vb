@@ -6,8 +6,8 @@ Namespace Tables
     <TypeConverter(GetType(SerializableExpandableObjectConverter))>
     Public Class F_Collaborateur
         ''' <summary>
-        ''' Shared by every caller in the process and keyed on "Prénom Nom". Entries, and the Sage
-        ''' objects they hold, stay until ClearCache.
+        ''' Shared by every caller in the process and keyed on "Prénom Nom" and the matricule.
+        ''' Entries, and the Sage objects they hold, stay until ClearCache.
         ''' </summary>
         Private Shared _Cache As New Dictionary(Of String, F_Collaborateur)
         Private _IBOCollaborateur As Objets100cLib.IBOCollaborateur
@@ -34,9 +34,8 @@ Namespace Tables
             End If
 
             ' The key is the first name and last name joined by one space, each part only if
-            ' non-empty. Prenom "A" and Nom "B" give "A B"; only Nom "B" gives "B"; both empty
-            ' give "". Staff with the same first and last name, or with no name at all, share one
-            ' entry.
+            ' non-empty, then a tab and the matricule. Prenom "A", Nom "B" and matricule "M1"
+            ' give "A B<tab>M1". Staff with the same names and matricule share one entry.
             Dim Key As String = ""
             If IBOCollaborateur.Prenom <> "" Then
                 Key = IBOCollaborateur.Prenom
@@ -45,6 +44,7 @@ Namespace Tables
                 If Key <> "" Then Key &= " "
                 Key &= IBOCollaborateur.Nom
             End If
+            Key &= vbTab & IBOCollaborateur.Matricule
             ' The first Sage object seen for a key is the one wrapped. A later call with another
             ' Sage object of the same key gets the existing wrapper, not one around the new
             ' object.
@@ -71,8 +71,7 @@ Namespace Tables
         <DisplayName("Prénom + Nom")>
         Public ReadOnly Property PrenomNom() As String
             Get
-                ' Uses the same join rule as the cache key in Read. For a cached wrapper this
-                ' equals its key as long as the names stay unchanged in Sage.
+                ' Uses the same join rule as the names in the cache key in Read.
                 Dim ReadPrenomNom As String = ""
                 If Not CO_Prenom = "" Then
                     ReadPrenomNom = CO_Prenom

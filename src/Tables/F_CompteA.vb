@@ -41,9 +41,8 @@ Namespace Tables
             End If
 
             ' Analytique must not be Nothing, since it is dereferenced here without a check. The
-            ' two strings are joined with no separator: CA_Num "921" and title "Axe" give
-            ' "921Axe", and any other pair with the same concatenation maps to the same entry.
-            Dim Key As String = IBOCompteA.CA_Num & IBOCompteA.Analytique.A_Intitule
+            ' two strings are joined by a tab: CA_Num "921" and title "Axe" give "921<tab>Axe".
+            Dim Key As String = IBOCompteA.CA_Num & vbTab & IBOCompteA.Analytique.A_Intitule
             ' The first Sage object seen for a key is the one kept. Later calls with a different
             ' object of the same key get the existing wrapper.
             If Not _Cache.ContainsKey(Key) Then

@@ -360,8 +360,8 @@ Namespace Tables
                     ' year. The range runs from start to end of the year, not start to now as
                     ' above. EC_Norme 2 is excluded and a NULL EC_Norme counts as 0.
                     sSQL = "SELECT MAX(DATEADD(d,EC_Jour - 1,JM_Date)) dateEc"
-                    sSQL += " FROM F_ECRITUREC fEcg"
-                    sSQL += " INNER JOIN F_JOURNAUX fCjr"
+                    sSQL += String.Format(" FROM {0}F_ECRITUREC fEcg", SageSQL.GetSchema())
+                    sSQL += String.Format(" INNER JOIN {0}F_JOURNAUX fCjr", SageSQL.GetSchema())
                     sSQL += "     ON fCjr.cbJO_Num = fEcg.cbJO_Num"
                     sSQL += " WHERE cbCT_Num = convert(varbinary(255),@P1)"
                     sSQL += " AND DATEADD(d,EC_Jour - 1,JM_Date) >= @P2"

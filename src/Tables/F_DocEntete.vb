@@ -179,8 +179,8 @@ Namespace Tables
 
         ''' <summary>
         ''' With IgnoreValorisation set, Valorisation, Acomptes, Echeances and Escompte stay Nothing
-        ''' and Lignes is empty. SwissQRBill reads _Valorisation.TotalTTC, so it needs an instance
-        ''' loaded with valuation.
+        ''' and Lignes is empty. SwissQRBill reads _Valorisation.TotalTTC, so without valuation it
+        ''' gives the error image.
         ''' </summary>
         Private Sub New(IBODocument As IBODocument3, Optional IgnoreValorisation As Boolean = False)
             _IBODocument = IBODocument
@@ -1152,7 +1152,9 @@ Namespace Tables
                 Else
                     Dim LastError As String = ""
                     Dim ReturnValue As Byte() = Nothing
-                    If _IBODocumentVente IsNot Nothing Then
+                    If _IBODocumentVente IsNot Nothing And _Valorisation Is Nothing Then
+                        LastError = "Valorisation is not set !"
+                    ElseIf _IBODocumentVente IsNot Nothing Then
 
                         If ModuleMain.SwissQRCodeConfiguration IsNot Nothing Then
                             Dim Bill As New Codecrete.SwissQRBill.Generator.Bill()
@@ -1160,7 +1162,7 @@ Namespace Tables
                             ' The default bank account is resolved first. The customer's bank, if
                             ' found, overrides it below.
                             If ModuleMain.SwissQRCodeConfiguration.DefaultBankCode <> "" Then
-                                Dim EB As DataRow = ModuleMain.SageSQL.GetDataRow($"SELECT EB_Compte, EB_IBAN, EB_Struct FROM F_EBANQUE WHERE EB_Abrege = '{Replace(ModuleMain.SwissQRCodeConfiguration.DefaultBankCode, "'", "''")}'")
+                                Dim EB As DataRow = ModuleMain.SageSQL.GetDataRow($"SELECT EB_Compte, EB_IBAN, EB_Struct FROM {ModuleMain.SageSQL.GetSchema()}F_EBANQUE WHERE EB_Abrege = '{Replace(ModuleMain.SwissQRCodeConfiguration.DefaultBankCode, "'", "''")}'")
                                 If EB IsNot Nothing Then
                                     ' When EB_Struct is 3 the account number is read from
                                     ' EB_Compte; otherwise it is read from EB_IBAN.
@@ -1178,7 +1180,7 @@ Namespace Tables
                             If ModuleMain.SwissQRCodeConfiguration.CustomerBankCodeCustomFieldName <> "" Then
                                 Try
                                     Dim CustomerBankCode As String = _IBODocumentVente.Client.InfoLibre.Item(ModuleMain.SwissQRCodeConfiguration.CustomerBankCodeCustomFieldName).ToString
-                                    Dim EB As DataRow = ModuleMain.SageSQL.GetDataRow($"SELECT EB_Compte, EB_IBAN, EB_Struct FROM F_EBANQUE WHERE EB_Abrege = '{Replace(CustomerBankCode, "'", "''")}'")
+                                    Dim EB As DataRow = ModuleMain.SageSQL.GetDataRow($"SELECT EB_Compte, EB_IBAN, EB_Struct FROM {ModuleMain.SageSQL.GetSchema()}F_EBANQUE WHERE EB_Abrege = '{Replace(CustomerBankCode, "'", "''")}'")
                                     If EB IsNot Nothing Then
                                         If FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowInt(EB, "EB_Struct", 0) = 3 Then
                                             IBAN = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(EB, "EB_Compte", "")
@@ -1259,8 +1261,8 @@ Namespace Tables
                                     ' SageSQL the currency stays "".
                                     If DO_Devise IsNot Nothing AndAlso DO_Devise.D_CodeISO <> "" Then Bill.Currency = DO_Devise.D_CodeISO
                                     If Bill.Currency = "" And ModuleMain.SageSQL IsNot Nothing Then
-                                        Dim Val As Integer = ModuleMain.SageSQL.GetValueAsInteger("select N_DeviseCompte from P_DOSSIER", 0, False)
-                                        Bill.Currency = ModuleMain.SageSQL.GetValue($"select D_CodeISO from P_DEVISE where cbIndice = {Val}", "", False)
+                                        Dim Val As Integer = ModuleMain.SageSQL.GetValueAsInteger($"select N_DeviseCompte from {ModuleMain.SageSQL.GetSchema()}P_DOSSIER", 0, False)
+                                        Bill.Currency = ModuleMain.SageSQL.GetValue($"select D_CodeISO from {ModuleMain.SageSQL.GetSchema()}P_DEVISE where cbIndice = {Val}", "", False)
                                     End If
                                     ' NeedSave becomes True only when a reference was built here,
                                     ' not when it was read from an information field. This keeps a
@@ -1453,7 +1455,7 @@ Namespace Tables
                                 200)
                         Dim ms As New System.IO.MemoryStream
                         bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
-                        ReturnValue = ms.GetBuffer
+                        ReturnValue = ms.ToArray
                         bmp.Dispose()
                         ms.Close()
                     End If

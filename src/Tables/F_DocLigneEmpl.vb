@@ -19,9 +19,9 @@ Namespace Tables
         <DisplayName("Emplacement")>
         Public ReadOnly Property DP_Code() As F_DepotEmpl
             Get
-                ' Returns Nothing when the line has no location. A wrapper is built only once a
-                ' location exists.
-                If (Not _IBODocumentLigneEmplacement.Emplacement Is Nothing) Then
+                ' Returns Nothing when no line object is held or the line has no location. A
+                ' wrapper is built only once a location exists.
+                If (Not _IBODocumentLigneEmplacement Is Nothing AndAlso Not _IBODocumentLigneEmplacement.Emplacement Is Nothing) Then
                     If (_F_DepotEmpl Is Nothing) Then
                         _F_DepotEmpl = New F_DepotEmpl(_IBODocumentLigneEmplacement.Emplacement)
                     End If
