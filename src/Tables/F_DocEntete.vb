@@ -1152,11 +1152,11 @@ Namespace Tables
                 Else
                     Dim LastError As String = ""
                     Dim ReturnValue As Byte() = Nothing
-                    If _IBODocumentVente IsNot Nothing And _Valorisation Is Nothing Then
-                        LastError = "Valorisation is not set !"
-                    ElseIf _IBODocumentVente IsNot Nothing Then
+                    If _IBODocumentVente IsNot Nothing Then
 
-                        If ModuleMain.SwissQRCodeConfiguration IsNot Nothing Then
+                        If _Valorisation Is Nothing Then
+                            LastError = "Valorisation is not set !"
+                        ElseIf ModuleMain.SwissQRCodeConfiguration IsNot Nothing Then
                             Dim Bill As New Codecrete.SwissQRBill.Generator.Bill()
                             Dim IBAN As String = ""
                             ' The default bank account is resolved first. The customer's bank, if
