@@ -58,20 +58,20 @@ Namespace OMObjects
       '-----Valorisation 
       If Not _IDocValorisation Is Nothing Then
         Dim tax As Objets100cLib.IBOTaxe3 = Nothing
-        Dim found As Boolean
+        Dim IncludeInTotals As Boolean
         For Each Taxe As Objets100cLib.IDocValoTaxe In _IDocValorisation.Taxes
           'MODIF 17/12/2025 : correction sur le calcul
-          found = True
+          IncludeInTotals = True
           If Not CPTAApplication Is Nothing AndAlso CPTAApplication.FactoryTaxe.ExistCode(Taxe.Code) Then
             tax = CPTAApplication.FactoryTaxe.ReadCode(Taxe.Code)
             ' Only a tax whose type read from the accounting application is neither 0 nor
             ' TaxeTypeTVAEncaiss is dropped from the four base totals. It still gets its slot in
             ' _Taxe and is still found by the lookups by code.
             If Not tax Is Nothing AndAlso tax.TA_Type <> 0 And Not tax.TA_Type = Objets100cLib.TaxeType.TaxeTypeTVAEncaiss Then
-              found = False
+              IncludeInTotals = False
             End If
           End If
-          If found Then
+          If IncludeInTotals Then
             _TotalTaxesBaseCalcul += Taxe.BaseCalcul
             _TotalTaxesBaseCalculDev += Taxe.BaseCalculDev
             _TotalTaxesBaseMontant += Taxe.Montant

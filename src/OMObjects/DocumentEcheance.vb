@@ -133,13 +133,13 @@ Namespace OMObjects
                     If (Not Me._IBODocumentEcheance.DocumentPart Is Nothing) Then
                         ' Only sales documents give a currency. Any other document type, a missing
                         ' document or a missing currency yields an empty string.
-                        Dim _IBODocumentVente As Objets100cLib.IBODocumentVente3 = TryCast(Me._IBODocumentEcheance.DocumentPart, Objets100cLib.IBODocumentVente3)
+                        Dim IBODocumentVente As Objets100cLib.IBODocumentVente3 = TryCast(Me._IBODocumentEcheance.DocumentPart, Objets100cLib.IBODocumentVente3)
 
-                        If (Not _IBODocumentVente Is Nothing) Then
-                            If (Not _IBODocumentVente.Devise Is Nothing) Then
+                        If (Not IBODocumentVente Is Nothing) Then
+                            If (Not IBODocumentVente.Devise Is Nothing) Then
                                 ' Assigning to the property name sets the getter's return value.
                                 ' The explicit Return makes that value the result right away.
-                                Devise = _IBODocumentVente.Devise.D_Intitule
+                                Devise = IBODocumentVente.Devise.D_Intitule
                                 Return Devise
                             End If
                         End If

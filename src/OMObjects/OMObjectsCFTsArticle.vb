@@ -288,7 +288,7 @@ Namespace OMObjects
         Private _IBOArticleTarifCategorie As IBOArticleTarifCategorie3
 
         Private _P_Cattarif As P_Cattarif = Nothing
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
 
         Private _Remises As New List(Of ArticleTarifQteCategorie)
 
@@ -408,11 +408,11 @@ Namespace OMObjects
                 ' The currency wrapper is built once and reused. Without a price row this returns
                 ' Nothing.
                 If Not _IBOArticleTarifCategorie Is Nothing _
-                AndAlso _F_Devise Is Nothing _
+                AndAlso _P_Devise Is Nothing _
                 Then
-                    _F_Devise = New P_Devise(_IBOArticleTarifCategorie.Devise)
+                    _P_Devise = New P_Devise(_IBOArticleTarifCategorie.Devise)
                 End If
-                DO_Devise = _F_Devise
+                DO_Devise = _P_Devise
             End Get
         End Property
 
@@ -510,7 +510,7 @@ Namespace OMObjects
         Private _IBOArticleTarifClient As IBOArticleTarifClient3
 
         Private _F_CompteT As F_CompteT_Client = Nothing
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
 
         Private _Remises As New List(Of ArticleTarifQteClient)
 
@@ -585,11 +585,11 @@ Namespace OMObjects
             Get
                 ' The currency wrapper is built once and reused.
                 If Not _IBOArticleTarifClient Is Nothing _
-                AndAlso _F_Devise Is Nothing _
+                AndAlso _P_Devise Is Nothing _
                 Then
-                    _F_Devise = New P_Devise(_IBOArticleTarifClient.Devise)
+                    _P_Devise = New P_Devise(_IBOArticleTarifClient.Devise)
                 End If
-                DO_Devise = _F_Devise
+                DO_Devise = _P_Devise
             End Get
         End Property
 
@@ -682,7 +682,7 @@ Namespace OMObjects
         Private _IBOArticleTarifFournisseur As IBOArticleTarifFournisseur3
 
         Private _Fournisseur As F_CompteT_Fournisseur = Nothing
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
         Private _P_Unite As P_Unite = Nothing
         Private _F_Article As F_Article = Nothing
 
@@ -868,11 +868,11 @@ Namespace OMObjects
             Get
                 ' The currency wrapper is built once and reused.
                 If Not _IBOArticleTarifFournisseur Is Nothing _
-                AndAlso _F_Devise Is Nothing _
+                AndAlso _P_Devise Is Nothing _
                 Then
-                    _F_Devise = New P_Devise(_IBOArticleTarifFournisseur.Devise)
+                    _P_Devise = New P_Devise(_IBOArticleTarifFournisseur.Devise)
                 End If
-                DO_Devise = _F_Devise
+                DO_Devise = _P_Devise
 
             End Get
         End Property

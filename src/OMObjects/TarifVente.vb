@@ -194,16 +194,16 @@ Namespace OMObjects
             Get
 
                 If _IBOArticleTarifClient IsNot Nothing Then
-                    If _F_Devise Is Nothing Then
-                        _F_Devise = New P_Devise(_IBOArticleTarifClient.Devise)
+                    If _P_Devise Is Nothing Then
+                        _P_Devise = New P_Devise(_IBOArticleTarifClient.Devise)
                     End If
                 End If
-                Return _F_Devise
+                Return _P_Devise
 
             End Get
         End Property
 
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
 
         <DisplayName("Hors remise")> _
         Public ReadOnly Property IsHorsRemise() As Boolean
@@ -312,15 +312,15 @@ Namespace OMObjects
         Public ReadOnly Property DO_Devise() As P_Devise
             Get
                 If _IBOFamilleTarifClient IsNot Nothing Then
-                    If _F_Devise Is Nothing Then
-                        _F_Devise = New P_Devise(_IBOFamilleTarifClient.Devise)
+                    If _P_Devise Is Nothing Then
+                        _P_Devise = New P_Devise(_IBOFamilleTarifClient.Devise)
                     End If
                 End If
-                Return _F_Devise
+                Return _P_Devise
             End Get
         End Property
 
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
 
         Private _P_Cattarif As P_Cattarif = Nothing
 
@@ -496,15 +496,15 @@ Namespace OMObjects
         Public ReadOnly Property DO_Devise() As P_Devise
             Get
                 If _IBOFamilleTarifFournisseur IsNot Nothing Then
-                    If _F_Devise Is Nothing Then
-                        _F_Devise = New P_Devise(_IBOFamilleTarifFournisseur.Devise)
+                    If _P_Devise Is Nothing Then
+                        _P_Devise = New P_Devise(_IBOFamilleTarifFournisseur.Devise)
                     End If
                 End If
-                Return _F_Devise
+                Return _P_Devise
             End Get
         End Property
 
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
     End Class
 
     Public Class TarifVente
@@ -514,7 +514,7 @@ Namespace OMObjects
 
         Private _ITarifVente As Objets100cLib.ITarifVente2
 
-        Private _F_Devise As P_Devise = Nothing
+        Private _P_Devise As P_Devise = Nothing
 
         <DisplayName("Prix de vente / prix de revient")> _
         Public ReadOnly Property Calcul() As Boolean
@@ -667,9 +667,9 @@ Namespace OMObjects
                         Case Objets100cLib.DomaineType.DomaineTypeVente
                             For Each ICompta As Objets100cLib.IBICategorieCompta In BScial.FactoryCategorieComptaVente.List
                                 If ICompta.Intitule <> "" Then
-                                    For Each ArtCompta As Objets100cLib.IBIParamCompta3 In IBOFamille.FactoryFamilleParamCompta.List
-                                        If ArtCompta.CategorieCompta Is ICompta Then
-                                            _FArtCompta(i) = New F_ArtCompta(ArtCompta)
+                                    For Each FamCompta As Objets100cLib.IBIParamCompta3 In IBOFamille.FactoryFamilleParamCompta.List
+                                        If FamCompta.CategorieCompta Is ICompta Then
+                                            _FArtCompta(i) = New F_ArtCompta(FamCompta)
                                             Exit For
                                         End If
                                     Next
@@ -679,9 +679,9 @@ Namespace OMObjects
                         Case Objets100cLib.DomaineType.DomaineTypeAchat
                             For Each ICompta As Objets100cLib.IBICategorieCompta In BScial.FactoryCategorieComptaAchat.List
                                 If ICompta.Intitule <> "" Then
-                                    For Each ArtCompta As Objets100cLib.IBIParamCompta3 In IBOFamille.FactoryFamilleParamCompta.List
-                                        If ArtCompta.CategorieCompta Is ICompta Then
-                                            _FArtCompta(i) = New F_ArtCompta(ArtCompta)
+                                    For Each FamCompta As Objets100cLib.IBIParamCompta3 In IBOFamille.FactoryFamilleParamCompta.List
+                                        If FamCompta.CategorieCompta Is ICompta Then
+                                            _FArtCompta(i) = New F_ArtCompta(FamCompta)
                                         End If
                                     Next
                                 End If
@@ -690,9 +690,9 @@ Namespace OMObjects
                         Case Objets100cLib.DomaineType.DomaineTypeStock
                             For Each ICompta As Objets100cLib.IBICategorieCompta In BScial.FactoryCategorieComptaStock.List
                                 If ICompta.Intitule <> "" Then
-                                    For Each ArtCompta As Objets100cLib.IBIParamCompta3 In IBOFamille.FactoryFamilleParamCompta.List
-                                        If ArtCompta.CategorieCompta Is ICompta Then
-                                            _FArtCompta(i) = New F_ArtCompta(ArtCompta)
+                                    For Each FamCompta As Objets100cLib.IBIParamCompta3 In IBOFamille.FactoryFamilleParamCompta.List
+                                        If FamCompta.CategorieCompta Is ICompta Then
+                                            _FArtCompta(i) = New F_ArtCompta(FamCompta)
                                         End If
                                     Next
                                 End If

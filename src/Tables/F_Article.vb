@@ -53,7 +53,7 @@ Namespace Tables
 
 		Private _IBOArticle As Objets100cLib.IBOArticle3
 		Private _F_Famille As F_Famille = Nothing
-		Private _F_ArticleSubsitution As F_Article = Nothing
+		Private _F_ArticleSubstitution As F_Article = Nothing
 		Private _P_Unite As P_Unite = Nothing
 		Private _P_Gamme1 As P_Gamme = Nothing
 		Private _P_Gamme2 As P_Gamme = Nothing
@@ -257,13 +257,13 @@ Namespace Tables
 			Me._DocLignesStocks = New List(Of F_DocLigne)
 			If (Me._IBOArticle IsNot Nothing) Then
 
-				Dim IBODocuments As Objets100cLib.BSCIALApplication100c = Me._IBOArticle.Stream
+				Dim Stream100c As Objets100cLib.BSCIALApplication100c = Me._IBOArticle.Stream
 
 				Dim UneLigneDoc As F_DocLigne
 				' The 1900–2999 date window is meant to take every line regardless of date. Each
 				' query is bounded by the first and last document type passed, here sales quotes
 				' through posted sales invoices.
-				For Each IBPDocLigne As Objets100cLib.IBODocumentVenteLigne3 In IBODocuments.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeVenteDevis, Objets100cLib.DocumentType.DocumentTypeVenteFactureCpta)
+				For Each IBPDocLigne As Objets100cLib.IBODocumentVenteLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeVenteDevis, Objets100cLib.DocumentType.DocumentTypeVenteFactureCpta)
 
 					' The second argument is passed as True for every line in this method.
 					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
@@ -272,7 +272,7 @@ Namespace Tables
 				Next
 
 				' Purchase lines, from purchase orders through posted purchase invoices.
-				For Each IBPDocLigne As Objets100cLib.IBODocumentAchatLigne3 In IBODocuments.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeAchatCommande, Objets100cLib.DocumentType.DocumentTypeAchatFactureCpta)
+				For Each IBPDocLigne As Objets100cLib.IBODocumentAchatLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeAchatCommande, Objets100cLib.DocumentType.DocumentTypeAchatFactureCpta)
 
 					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
 					Me._DocLignesAchats.Add(UneLigneDoc)
@@ -280,7 +280,7 @@ Namespace Tables
 				Next
 
 				' Internal documents, types Interne1 through Interne6.
-				For Each IBPDocLigne As Objets100cLib.IBODocumentInterneLigne3 In IBODocuments.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeInterne1, Objets100cLib.DocumentType.DocumentTypeInterne6)
+				For Each IBPDocLigne As Objets100cLib.IBODocumentInterneLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeInterne1, Objets100cLib.DocumentType.DocumentTypeInterne6)
 
 					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
 					Me._DocLignesInternes.Add(UneLigneDoc)
@@ -288,7 +288,7 @@ Namespace Tables
 				Next
 
 				' Stock documents, from stock-in movements through manufacturing orders.
-				For Each IBPDocLigne As Objets100cLib.IBODocumentStockLigne3 In IBODocuments.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeStockMouvIn, Objets100cLib.DocumentType.DocumentTypeStockFabrication)
+				For Each IBPDocLigne As Objets100cLib.IBODocumentStockLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeStockMouvIn, Objets100cLib.DocumentType.DocumentTypeStockFabrication)
 
 					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
 					Me._DocLignesStocks.Add(UneLigneDoc)
@@ -582,11 +582,11 @@ Namespace Tables
 						' Builds a new wrapper directly rather than through Read, so the
 						' substitute is not cached, is not shared with other Read results, and
 						' never has its document lines loaded.
-						If (_F_ArticleSubsitution Is Nothing) Then
-							_F_ArticleSubsitution = New F_Article(_IBOArticle.ArticleSubstitution, LoadAllData:=False)
+						If (_F_ArticleSubstitution Is Nothing) Then
+							_F_ArticleSubstitution = New F_Article(_IBOArticle.ArticleSubstitution, LoadAllData:=False)
 						End If
 					End If
-					Return Me._F_ArticleSubsitution
+					Return Me._F_ArticleSubstitution
 				End If
 				Return Nothing
 			End Get

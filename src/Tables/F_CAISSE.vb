@@ -12,7 +12,7 @@ Public Class F_Caisse
     Private _Collaborateur As F_Collaborateur = Nothing
     Private _Caissier As F_Collaborateur = Nothing
     Private _Depot As F_Depot = Nothing
-    Private _CA_Intiule As String
+    Private _CA_Intitule As String
 
 
     ''' <summary>
@@ -49,7 +49,7 @@ Public Class F_Caisse
         Dim ligne_caisse As DataRow = ModuleMain.SageSQL.GetDataRow(String.Format("SELECT * FROM {0}F_Caisse WHERE CA_No = {1}", ModuleMain.SageSQL.GetSchema, CA_No))
         If ligne_caisse Is Nothing Then Exit Sub
 
-        _CA_Intiule = Helpers.Data.DataRowString(ligne_caisse, "CA_Intitule", "")
+        _CA_Intitule = Helpers.Data.DataRowString(ligne_caisse, "CA_Intitule", "")
 
         'client
         Dim Num_Client As String = Helpers.Data.DataRowString(ligne_caisse, "CT_Num", "")
@@ -90,7 +90,7 @@ Public Class F_Caisse
         Get
             ' This is Nothing when no row was loaded, and an empty string when the column is
             ' empty.
-            Return _CA_Intiule
+            Return _CA_Intitule
         End Get
     End Property
 

@@ -28,7 +28,7 @@ Namespace Tables
         'FNumSectionAnaIFRS
         Private _F_CompteAIFRS As F_CompteA = Nothing
 
-        Private _Represetant As F_Collaborateur = Nothing
+        Private _Representant As F_Collaborateur = Nothing
 
         Private _Acheteur As F_Collaborateur = Nothing
 
@@ -412,17 +412,17 @@ Namespace Tables
                     ' PortefeuilleCommande.
                     Dim montantTTCBL As Double = MontantTTCDocument(_IBOClient.CT_Num, 3, 3)
 
-                    Dim montantTTCBLNonSolde As Double = MontantTTCDocument(_IBOClient.CT_Num, 4, 4)
+                    Dim montantTTCReprise As Double = MontantTTCDocument(_IBOClient.CT_Num, 4, 4)
 
-                    Dim montantTTCFactureNonSolde As Double = MontantTTCDocument(_IBOClient.CT_Num, 5, 5)
+                    Dim montantTTCAvoir As Double = MontantTTCDocument(_IBOClient.CT_Num, 5, 5)
 
-                    Dim montantTTCFactureSituation As Double = MontantTTCDocument(_IBOClient.CT_Num, 6, 6)
+                    Dim montantTTCFacture As Double = MontantTTCDocument(_IBOClient.CT_Num, 6, 6)
 
                     ' The range is inclusive at both ends, so 1 to 2 covers both types.
                     _PortefeuilleCommande = MontantTTCDocument(_IBOClient.CT_Num, 1, 2)
 
                     'Valeur non comptabilisée NON SOLDE
-                    _Portefeuille = Math.Round(montantTTCBL + montantTTCFactureSituation, 2)
+                    _Portefeuille = Math.Round(montantTTCBL + montantTTCFacture, 2)
 
                     ' Example: balance 1000, Portefeuille 300, TotalReglement 200 and credit
                     ' insurance 500 give RisqueReel 1000 + 300 - 200 - 500 = 600.
@@ -1253,10 +1253,10 @@ Namespace Tables
     <TypeConverter(GetType(ExpandableObjectConverter))> _
         Public ReadOnly Property CO_No() As F_Collaborateur
             Get
-                If (Not _IBOClient Is Nothing) AndAlso (Not _IBOClient.Representant Is Nothing) AndAlso (_Represetant Is Nothing) Then
-                    _Represetant = F_Collaborateur.Read(_IBOClient.Representant)
+                If (Not _IBOClient Is Nothing) AndAlso (Not _IBOClient.Representant Is Nothing) AndAlso (_Representant Is Nothing) Then
+                    _Representant = F_Collaborateur.Read(_IBOClient.Representant)
                 End If
-                Return _Represetant
+                Return _Representant
             End Get
         End Property
 

@@ -47,7 +47,7 @@ Namespace Tables
         Private _InverserMontant As Boolean = False
         Private _DO_PieceOrig As String = ""
         Private _cbMarq As Integer = 0
-        Private _dO_FactureFrs As String = ""
+        Private _DO_FactureFrs As String = ""
         Private _DO_DateExpedition As Date = Nothing
 
         ''' <summary>
@@ -160,7 +160,7 @@ Namespace Tables
                 Dim tbl As DataRow = ModuleMain.SageSQL.GetDataRow($"SELECT * FROM {ModuleMain.SageSQL.GetSchema()}F_DOCENTETE WHERE DO_Piece = '{Replace(_IBODocument.DO_Piece, "'", "''")}' AND DO_Type = {FenvaRio.Sage.ObjetsMetiers.Helpers.Documents.DocumentTypeOMToIndex(_IBODocument.DO_Type)}")
                 If tbl IsNot Nothing Then
                     _DO_PieceOrig = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(tbl, "DO_PieceOrig", "")
-                    _dO_FactureFrs = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(tbl, "DO_FactureFrs", "")
+                    _DO_FactureFrs = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(tbl, "DO_FactureFrs", "")
                     _DO_DateExpedition = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowDate(tbl, "DO_DateExpedition")
                     If FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowInt(tbl, "CA_No", 0) <> 0 Then
                         _F_Caisse = F_Caisse.Read(FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowInt(tbl, "CA_No", 0))
@@ -240,7 +240,7 @@ Namespace Tables
                     ' reference formats and is 0 when no row was found.
                     _cbMarq = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowInt(tbl, "cbMarq", 0)
                     _DO_PieceOrig = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(tbl, "DO_PieceOrig", "")
-                    _dO_FactureFrs = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(tbl, "DO_FactureFrs", "")
+                    _DO_FactureFrs = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowString(tbl, "DO_FactureFrs", "")
                     _DO_DateExpedition = FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowDate(tbl, "DO_DateExpedition")
                     If FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowInt(tbl, "CA_No", 0) <> 0 Then
                         _F_Caisse = F_Caisse.Read(FenvaRio.Sage.ObjetsMetiers.Helpers.Data.DataRowInt(tbl, "CA_No", 0))
@@ -1129,7 +1129,7 @@ Namespace Tables
         <DisplayName("Numéro facture fournisseur")>
         Public ReadOnly Property DO_FactureFrs As String
             Get
-                Return _dO_FactureFrs
+                Return _DO_FactureFrs
             End Get
         End Property
 

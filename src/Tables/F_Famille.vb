@@ -12,9 +12,9 @@ Namespace Tables
         Private _IBOFamille As Objets100cLib.IBOFamille3
         Private _P_Unite As P_Unite = Nothing
         Private _FA_Central As F_Famille = Nothing
-        Private _AR_Frais01 As OMObjects.FraisElem = Nothing
-        Private _AR_Frais02 As OMObjects.FraisElem = Nothing
-        Private _AR_Frais03 As OMObjects.FraisElem = Nothing
+        Private _FA_Frais01 As OMObjects.FraisElem = Nothing
+        Private _FA_Frais02 As OMObjects.FraisElem = Nothing
+        Private _FA_Frais03 As OMObjects.FraisElem = Nothing
 
         Private _ParamComptaVente As OMObjects.ParamComptaVente = Nothing
         Private _ParamComptaStock As OMObjects.ParamComptaVente = Nothing
@@ -66,51 +66,51 @@ Namespace Tables
         Private Sub New(ByVal IBOFamille As Objets100cLib.IBOFamille3)
 
             _IBOFamille = IBOFamille
-            Dim XSearch As Objets100cLib.IBPProduit2
+            Dim Catalogue As Objets100cLib.IBPProduit2
 
             If (Not _IBOFamille.Catalogue Is Nothing) Then
 
-                XSearch = _IBOFamille.Catalogue
+                Catalogue = _IBOFamille.Catalogue
 
                 Dim Niveau As Integer = 1
 
                 ' Walks up at most three parents, so Niveau ends between 1 and 4. With a deeper
                 ' chain, counting stops at 4 and the four levels nearest the family are used.
-                If (Not XSearch.CatalogueParent Is Nothing) Then : XSearch = XSearch.CatalogueParent : Niveau = 2 : End If
-                If (Not XSearch.CatalogueParent Is Nothing) Then : XSearch = XSearch.CatalogueParent : Niveau = 3 : End If
-                If (Not XSearch.CatalogueParent Is Nothing) Then : XSearch = XSearch.CatalogueParent : Niveau = 4 : End If
+                If (Not Catalogue.CatalogueParent Is Nothing) Then : Catalogue = Catalogue.CatalogueParent : Niveau = 2 : End If
+                If (Not Catalogue.CatalogueParent Is Nothing) Then : Catalogue = Catalogue.CatalogueParent : Niveau = 3 : End If
+                If (Not Catalogue.CatalogueParent Is Nothing) Then : Catalogue = Catalogue.CatalogueParent : Niveau = 4 : End If
 
-                ' The walk above moved XSearch to the top of the chain, so it is reset to the
+                ' The walk above moved Catalogue to the top of the chain, so it is reset to the
                 ' family's own catalogue before the labels are read.
-                XSearch = _IBOFamille.Catalogue
+                Catalogue = _IBOFamille.Catalogue
 
                 ' Catalogue1 is always the topmost level found, and the family's own catalogue
                 ' lands at position Niveau. For example, a leaf with two parents gives Niveau 3:
                 ' Catalogue1 is the grandparent, Catalogue2 the parent, Catalogue3 the leaf, and
                 ' Catalogue4 is empty.
                 If (Niveau = 4) Then
-                    _Catalogue1 = XSearch.CatalogueParent.CatalogueParent.CatalogueParent.CP_Intitule
-                    _Catalogue2 = XSearch.CatalogueParent.CatalogueParent.CP_Intitule
-                    _Catalogue3 = XSearch.CatalogueParent.CP_Intitule
-                    _Catalogue4 = XSearch.CP_Intitule
+                    _Catalogue1 = Catalogue.CatalogueParent.CatalogueParent.CatalogueParent.CP_Intitule
+                    _Catalogue2 = Catalogue.CatalogueParent.CatalogueParent.CP_Intitule
+                    _Catalogue3 = Catalogue.CatalogueParent.CP_Intitule
+                    _Catalogue4 = Catalogue.CP_Intitule
                 End If
 
                 If (Niveau = 3) Then
-                    _Catalogue1 = XSearch.CatalogueParent.CatalogueParent.CP_Intitule
-                    _Catalogue2 = XSearch.CatalogueParent.CP_Intitule
-                    _Catalogue3 = XSearch.CP_Intitule
+                    _Catalogue1 = Catalogue.CatalogueParent.CatalogueParent.CP_Intitule
+                    _Catalogue2 = Catalogue.CatalogueParent.CP_Intitule
+                    _Catalogue3 = Catalogue.CP_Intitule
                     _Catalogue4 = ""
                 End If
 
                 If (Niveau = 2) Then
-                    _Catalogue1 = XSearch.CatalogueParent.CP_Intitule
-                    _Catalogue2 = XSearch.CP_Intitule
+                    _Catalogue1 = Catalogue.CatalogueParent.CP_Intitule
+                    _Catalogue2 = Catalogue.CP_Intitule
                     _Catalogue3 = ""
                     _Catalogue4 = ""
                 End If
 
                 If (Niveau = 1) Then
-                    _Catalogue1 = XSearch.CP_Intitule
+                    _Catalogue1 = Catalogue.CP_Intitule
                     _Catalogue2 = ""
                     _Catalogue3 = ""
                     _Catalogue4 = ""
@@ -399,12 +399,12 @@ Namespace Tables
         Public ReadOnly Property FA_Frais01() As OMObjects.FraisElem
             Get
                 If (Not _IBOFamille Is Nothing) Then
-                    If (_AR_Frais01 Is Nothing) Then
+                    If (_FA_Frais01 Is Nothing) Then
                         ' Wraps cost slot 1 of the family. It is built on first read and then
                         ' reused.
-                        _AR_Frais01 = New OMObjects.FraisElem(_IBOFamille.Frais(1))
+                        _FA_Frais01 = New OMObjects.FraisElem(_IBOFamille.Frais(1))
                     End If
-                    Return _AR_Frais01
+                    Return _FA_Frais01
                 Else
                     Return Nothing
                 End If
@@ -415,10 +415,10 @@ Namespace Tables
         Public ReadOnly Property FA_Frais02() As OMObjects.FraisElem
             Get
                 If (Not _IBOFamille Is Nothing) Then
-                    If (_AR_Frais02 Is Nothing) Then
-                        _AR_Frais02 = New OMObjects.FraisElem(_IBOFamille.Frais(2))
+                    If (_FA_Frais02 Is Nothing) Then
+                        _FA_Frais02 = New OMObjects.FraisElem(_IBOFamille.Frais(2))
                     End If
-                    Return _AR_Frais02
+                    Return _FA_Frais02
                 Else
                     Return Nothing
                 End If
@@ -429,10 +429,10 @@ Namespace Tables
         Public ReadOnly Property FA_Frais03() As OMObjects.FraisElem
             Get
                 If (Not _IBOFamille Is Nothing) Then
-                    If (_AR_Frais03 Is Nothing) Then
-                        _AR_Frais03 = New OMObjects.FraisElem(_IBOFamille.Frais(3))
+                    If (_FA_Frais03 Is Nothing) Then
+                        _FA_Frais03 = New OMObjects.FraisElem(_IBOFamille.Frais(3))
                     End If
-                    Return _AR_Frais03
+                    Return _FA_Frais03
                 Else
                     Return Nothing
                 End If

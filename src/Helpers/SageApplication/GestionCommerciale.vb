@@ -53,9 +53,9 @@ Namespace Helpers.SageApplication
             ' Nothing equals 0 for an Integer, so this skips processes without a main window
             ' handle.
             If GecoMaesHwnd <> Nothing Then
-                Dim MainWindowGA As New ManagedWinapi.Windows.SystemWindow(New System.IntPtr(GecoMaesHwnd))
+                Dim MainWindowGecoMaes As New ManagedWinapi.Windows.SystemWindow(New System.IntPtr(GecoMaesHwnd))
                 Try
-                    For Each Window As ManagedWinapi.Windows.SystemWindow In MainWindowGA.AllDescendantWindows
+                    For Each Window As ManagedWinapi.Windows.SystemWindow In MainWindowGecoMaes.AllDescendantWindows
                         If Window.Title.Contains(DO_Piece) Then
                             ' Ne pas utiliser close qui ferme GecoMaes
                             Window.SendClose()
