@@ -37,10 +37,8 @@ Namespace Tables
 			' The cache lookup uses only AR_Ref. A different IBOArticle3 object for the same
 			' reference gets the first wrapper back, still bound to the first COM object.
 			If Not _Cache.ContainsKey(IBOArticle.AR_Ref) Then
-				' Création de l'objet
-				Dim Article As New F_Article(IBOArticle, LoadAllData)
-				' Ajout dans cache
-				_Cache.Add(IBOArticle.AR_Ref, Article)
+				' Création de l'objet et ajout dans cache
+				_Cache.Add(IBOArticle.AR_Ref, New F_Article(IBOArticle, LoadAllData))
 			ElseIf LoadAllData AndAlso _Cache(IBOArticle.AR_Ref).Lignes Is Nothing Then
 				_Cache(IBOArticle.AR_Ref).ChargeLignes()
 			End If
@@ -259,39 +257,34 @@ Namespace Tables
 
 				Dim Stream100c As Objets100cLib.BSCIALApplication100c = Me._IBOArticle.Stream
 
-				Dim UneLigneDoc As F_DocLigne
 				' The 1900–2999 date window is meant to take every line regardless of date. Each
 				' query is bounded by the first and last document type passed, here sales quotes
 				' through posted sales invoices.
 				For Each IBPDocLigne As Objets100cLib.IBODocumentVenteLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeVenteDevis, Objets100cLib.DocumentType.DocumentTypeVenteFactureCpta)
 
 					' The second argument is passed as True for every line in this method.
-					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
-					Me._DocLignesVentes.Add(UneLigneDoc)
+					Me._DocLignesVentes.Add(New F_DocLigne(IBPDocLigne, True))
 
 				Next
 
 				' Purchase lines, from purchase orders through posted purchase invoices.
 				For Each IBPDocLigne As Objets100cLib.IBODocumentAchatLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeAchatCommande, Objets100cLib.DocumentType.DocumentTypeAchatFactureCpta)
 
-					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
-					Me._DocLignesAchats.Add(UneLigneDoc)
+					Me._DocLignesAchats.Add(New F_DocLigne(IBPDocLigne, True))
 
 				Next
 
 				' Internal documents, types Interne1 through Interne6.
 				For Each IBPDocLigne As Objets100cLib.IBODocumentInterneLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeInterne1, Objets100cLib.DocumentType.DocumentTypeInterne6)
 
-					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
-					Me._DocLignesInternes.Add(UneLigneDoc)
+					Me._DocLignesInternes.Add(New F_DocLigne(IBPDocLigne, True))
 
 				Next
 
 				' Stock documents, from stock-in movements through manufacturing orders.
 				For Each IBPDocLigne As Objets100cLib.IBODocumentStockLigne3 In Stream100c.FactoryDocumentLigne.QueryArticle(Me._IBOArticle, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeStockMouvIn, Objets100cLib.DocumentType.DocumentTypeStockFabrication)
 
-					UneLigneDoc = New F_DocLigne(IBPDocLigne, True)
-					Me._DocLignesStocks.Add(UneLigneDoc)
+					Me._DocLignesStocks.Add(New F_DocLigne(IBPDocLigne, True))
 
 				Next
 

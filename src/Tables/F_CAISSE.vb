@@ -32,8 +32,7 @@ Public Class F_Caisse
         ' An object is cached even if its row was not found or no connection existed. It then
         ' stays empty until ClearCache.
         If Not _Cache.ContainsKey(CA_No) Then
-            Dim Item As New F_Caisse(CA_No)
-            _Cache.Add(CA_No, Item)
+            _Cache.Add(CA_No, New F_Caisse(CA_No))
         End If
         Return _Cache(CA_No)
     End Function

@@ -49,8 +49,7 @@ Namespace Tables
             ' Sage object of the same key gets the existing wrapper, not one around the new
             ' object.
             If Not _Cache.ContainsKey(Key) Then
-                Dim F_Collaborateur As New F_Collaborateur(IBOCollaborateur)
-                _Cache.Add(Key, F_Collaborateur)
+                _Cache.Add(Key, New F_Collaborateur(IBOCollaborateur))
             End If
 
             Return _Cache(Key)

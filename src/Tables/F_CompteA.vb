@@ -46,8 +46,7 @@ Namespace Tables
             ' The first Sage object seen for a key is the one kept. Later calls with a different
             ' object of the same key get the existing wrapper.
             If Not _Cache.ContainsKey(Key) Then
-                Dim F_CompteA As New F_CompteA(IBOCompteA)
-                _Cache.Add(Key, F_CompteA)
+                _Cache.Add(Key, New F_CompteA(IBOCompteA))
             End If
 
             Return _Cache(Key)

@@ -106,10 +106,10 @@ Namespace Tables
                 Return Nothing
             End If
             If Not _Cache.ContainsKey(IBOClient.CT_Num) Then
-                Dim _o As New F_CompteT_Client(IBOClient, LoadAllData)
+                Dim Client As New F_CompteT_Client(IBOClient, LoadAllData)
                 ' The key is read back from the new object. It matches the lookup key because the
                 ' constructor stores IBOClient before anything else.
-                _Cache.Add(_o.CT_Num, _o)
+                _Cache.Add(Client.CT_Num, Client)
             End If
             Return _Cache(IBOClient.CT_Num)
         End Function
@@ -138,8 +138,7 @@ Namespace Tables
             ' for every account; LoadAllData only governs sales documents.
             If (Not _IBOClient Is Nothing) Then
                 For Each _cont As Objets100cLib.IBOTiersContact3 In _IBOClient.FactoryTiersContact.List
-                    Dim _o As New F_ContactT(_cont)
-                    _Contacts.Add(_o)
+                    _Contacts.Add(New F_ContactT(_cont))
                 Next
             End If
 
@@ -148,8 +147,7 @@ Namespace Tables
             _Livraisons = New List(Of F_Livraison)
             If (Not _IBOClient Is Nothing) Then
                 For Each _livr As Objets100cLib.IBOClientLivraison3 In _IBOClient.FactoryClientLivraison.List
-                    Dim _o As New F_Livraison(_livr)
-                    _Livraisons.Add(_o)
+                    _Livraisons.Add(New F_Livraison(_livr))
                 Next
             End If
 
@@ -218,10 +216,9 @@ Namespace Tables
             If ((Not SageSQL Is Nothing) And (Not DossierParamCial Is Nothing)) Then
                 ' The note is read only when the SQL helper and the commercial settings are both
                 ' available; otherwise CT_Note stays empty.
-                Dim sSQL As String = ""
                 ' The account number goes inside a quoted literal, hence ValeurSQL. The table name
                 ' takes the schema prefix from SageSQL.GetSchema.
-                sSQL = String.Format("SELECT CT_Note FROM {0}F_COMPTETNOTE WHERE CT_Num ='{1}'", SageSQL.GetSchema(), ValeurSQL(_IBOClient.CT_Num))
+                Dim sSQL As String = String.Format("SELECT CT_Note FROM {0}F_COMPTETNOTE WHERE CT_Num ='{1}'", SageSQL.GetSchema(), ValeurSQL(_IBOClient.CT_Num))
                 _CT_Note = SageSQL.GetValue(sSQL, "", False)
             End If
 
@@ -463,9 +460,7 @@ Namespace Tables
             ' whose DO_Type lies between DO_Type_De and Do_Type_A inclusive. Lines join headers on
             ' both type and piece number. SageSQL is used without a check, so call this only where
             ' it is known to be set, as InitialiseSolde does.
-            Dim sSQL As String = ""
-
-            sSQL = "SELECT "
+            Dim sSQL As String = "SELECT "
             sSQL += " SUM (DL_MontantTTC) MontantTTC"
             sSQL += String.Format(" FROM {0}F_DOCENTETE fEnt INNER JOIN {1}F_DOCLIGNE fLig ON (fEnt.DO_Type = fLig.DO_Type AND fEnt.cbDO_Piece = fLig.cbDO_Piece)", SageSQL.GetSchema(), SageSQL.GetSchema())
             sSQL += " WHERE fEnt.cbDO_Tiers = convert(varbinary(255),@P1)"
@@ -1307,8 +1302,7 @@ Namespace Tables
                 ' the shared cache, has no sales documents, and runs its own balance queries on
                 ' first access.
                 If (Not _IBOClient Is Nothing) AndAlso (Not _IBOClient.TiersPayeur Is Nothing) AndAlso (_ComptePayeur Is Nothing) AndAlso CPTAApplication.FactoryClient.ExistNumero(_IBOClient.TiersPayeur.CT_Num) Then
-                    Dim cpt As IBOClient3 = CPTAApplication.FactoryClient.ReadNumero(_IBOClient.TiersPayeur.CT_Num)
-                    _ComptePayeur = New F_CompteT_Client(cpt, False)
+                    _ComptePayeur = New F_CompteT_Client(CPTAApplication.FactoryClient.ReadNumero(_IBOClient.TiersPayeur.CT_Num), False)
                 End If
                 Return _ComptePayeur
             End Get

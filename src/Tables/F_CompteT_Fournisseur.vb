@@ -66,8 +66,8 @@ Namespace Tables
         Public Shared Function Read(ByRef IBOFournisseur As Objets100cLib.IBOFournisseur3, Optional ByVal Full As Boolean = False) As F_CompteT_Fournisseur
             If IBOFournisseur Is Nothing Then Return Nothing
             If Not _Cache.ContainsKey(IBOFournisseur.CT_Num) Then
-                Dim tmp As New F_CompteT_Fournisseur(IBOFournisseur, Full)
-                _Cache.Add(tmp.CT_Num, tmp)
+                Dim Fournisseur As New F_CompteT_Fournisseur(IBOFournisseur, Full)
+                _Cache.Add(Fournisseur.CT_Num, Fournisseur)
             End If
             Return _Cache(IBOFournisseur.CT_Num)
         End Function
@@ -83,11 +83,9 @@ Namespace Tables
             ' Created before the Nothing check, so Contacts is never Nothing; it is an empty list
             ' when there are no contacts.
             _Contacts = New List(Of F_ContactT)
-            Dim _Contact As F_ContactT
             If Me._IBOFournisseur IsNot Nothing Then
                 For Each IBOTiersContact As IBOTiersContact3 In Me._IBOFournisseur.FactoryTiersContact.List
-                    _Contact = New F_ContactT(IBOTiersContact)
-                    _Contacts.Add(_Contact)
+                    _Contacts.Add(New F_ContactT(IBOTiersContact))
                 Next
             End If
 
@@ -149,10 +147,9 @@ Namespace Tables
             ' The note is read once here. It stays empty when either SageSQL or DossierParamCial
             ' is Nothing.
             If SageSQL IsNot Nothing And DossierParamCial IsNot Nothing Then
-                Dim sSQL As String = ""
                 ' Single quotes in the supplier number are doubled so the value stays inside the
                 ' SQL string literal. For example, AB'1 is sent as 'AB''1'.
-                sSQL = String.Format("SELECT CT_Note FROM {0}F_COMPTETNOTE WHERE CT_Num ='{1}'", SageSQL.GetSchema, Replace(_IBOFournisseur.CT_Num, "'", "''"))
+                Dim sSQL As String = String.Format("SELECT CT_Note FROM {0}F_COMPTETNOTE WHERE CT_Num ='{1}'", SageSQL.GetSchema, Replace(_IBOFournisseur.CT_Num, "'", "''"))
                 _CT_Note = SageSQL.GetValue(sSQL, "", False)
             End If
 

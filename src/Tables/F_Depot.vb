@@ -49,8 +49,7 @@ Public Class F_Depot
         If Not _Cache.ContainsKey(IBODepotKey) Then
             ' The constructor is private, so every F_Depot is created here and stored in the
             ' shared cache.
-            Dim FDepot As New F_Depot(IBODepot)
-            _Cache.Add(IBODepotKey, FDepot)
+            _Cache.Add(IBODepotKey, New F_Depot(IBODepot))
         End If
 
         Return _Cache(IBODepotKey)

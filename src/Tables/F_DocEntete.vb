@@ -68,11 +68,9 @@ Namespace Tables
             If IBODocumentLigne Is Nothing Then
                 Read = Nothing
             Else
-                Dim tempKey As String = ""
-                tempKey = IBODocumentLigne.Document.Souche.Intitule & FenvaRio.Sage.ObjetsMetiers.Helpers.Documents.DocumentTypeOMToIndex(IBODocumentLigne.Document.DO_Type).ToString & IBODocumentLigne.Document.DO_Piece
+                Dim tempKey As String = IBODocumentLigne.Document.Souche.Intitule & FenvaRio.Sage.ObjetsMetiers.Helpers.Documents.DocumentTypeOMToIndex(IBODocumentLigne.Document.DO_Type).ToString & IBODocumentLigne.Document.DO_Piece
                 If _LoadedDocuments.ContainsKey(tempKey) = False Then
-                    Dim DocEntete As F_DocEntete = New F_DocEntete(IBODocumentLigne:=IBODocumentLigne)
-                    _LoadedDocuments.Add(tempKey, DocEntete)
+                    _LoadedDocuments.Add(tempKey, New F_DocEntete(IBODocumentLigne:=IBODocumentLigne))
                 End If
 
                 Read = _LoadedDocuments(tempKey)
@@ -87,8 +85,7 @@ Namespace Tables
             If IBODocument Is Nothing Then
                 Read = Nothing
             Else
-                Dim tempKey As String = ""
-                tempKey = IBODocument.Souche.Intitule & FenvaRio.Sage.ObjetsMetiers.Helpers.Documents.DocumentTypeOMToIndex(IBODocument.DO_Type).ToString & IBODocument.DO_Piece
+                Dim tempKey As String = IBODocument.Souche.Intitule & FenvaRio.Sage.ObjetsMetiers.Helpers.Documents.DocumentTypeOMToIndex(IBODocument.DO_Type).ToString & IBODocument.DO_Piece
                 If _LoadedDocuments.ContainsKey(tempKey) = False Then
                     Dim DocEntete As F_DocEntete = New F_DocEntete(IBODocument:=IBODocument, IgnoreValorisation:=IgnoreValorisation)
                     ' The key is checked again after construction. If it was added meanwhile, the
@@ -194,13 +191,9 @@ Namespace Tables
             End If
 
             _Medias = New List(Of F_DocEnteteMedia)
-            Dim MediaItem As F_DocEnteteMedia
             If _IBODocument IsNot Nothing Then
-                Dim Index As Integer = 0
                 For Each Media As IBODocumentMedia In _IBODocument.FactoryDocumentMedia.List
-                    Index = Index + 1
-                    MediaItem = New F_DocEnteteMedia(Media)
-                    _Medias.Add(MediaItem)
+                    _Medias.Add(New F_DocEnteteMedia(Media))
                 Next
             End If
 
@@ -1261,8 +1254,8 @@ Namespace Tables
                                     ' SageSQL the currency stays "".
                                     If DO_Devise IsNot Nothing AndAlso DO_Devise.D_CodeISO <> "" Then Bill.Currency = DO_Devise.D_CodeISO
                                     If Bill.Currency = "" And ModuleMain.SageSQL IsNot Nothing Then
-                                        Dim Val As Integer = ModuleMain.SageSQL.GetValueAsInteger($"select N_DeviseCompte from {ModuleMain.SageSQL.GetSchema()}P_DOSSIER", 0, False)
-                                        Bill.Currency = ModuleMain.SageSQL.GetValue($"select D_CodeISO from {ModuleMain.SageSQL.GetSchema()}P_DEVISE where cbIndice = {Val}", "", False)
+                                        Dim DeviseCompte As Integer = ModuleMain.SageSQL.GetValueAsInteger($"select N_DeviseCompte from {ModuleMain.SageSQL.GetSchema()}P_DOSSIER", 0, False)
+                                        Bill.Currency = ModuleMain.SageSQL.GetValue($"select D_CodeISO from {ModuleMain.SageSQL.GetSchema()}P_DEVISE where cbIndice = {DeviseCompte}", "", False)
                                     End If
                                     ' NeedSave becomes True only when a reference was built here,
                                     ' not when it was read from an information field. This keeps a
@@ -1365,8 +1358,7 @@ Namespace Tables
                                     Else
                                         BillInformation.VatRateDetails = New List(Of (Decimal, Decimal))
                                         For Each Taxe As IDocValoTaxe In _IBODocumentVente.Valorisation.Taxes
-                                            Dim tempValue As (Decimal, Decimal) = New ValueTuple(Of Decimal, Decimal)(Taxe.Taux, Taxe.BaseCalcul)
-                                            BillInformation.VatRateDetails.Add(tempValue)
+                                            BillInformation.VatRateDetails.Add(New ValueTuple(Of Decimal, Decimal)(Taxe.Taux, Taxe.BaseCalcul))
                                         Next
                                     End If
 
@@ -1379,12 +1371,11 @@ Namespace Tables
                                         For Each Echeance As IBODocumentEcheance3 In _IBODocumentVente.FactoryDocumentEcheance.List
                                             If Echeance.DR_Equil = True Then
                                                 Dim tempDay As Integer = DateDiff(DateInterval.Day, DO_Date, Echeance.DR_Date)
-                                                Dim tempdate As (Decimal, Integer) = New ValueTuple(Of Decimal, Integer)(0, tempDay)
                                                 ' The list is recreated for each flagged
                                                 ' installment, so only the last one flagged DR_Equil
                                                 ' is kept.
                                                 BillInformation.PaymentConditions = New List(Of (Decimal, Integer))
-                                                BillInformation.PaymentConditions.Add(tempdate)
+                                                BillInformation.PaymentConditions.Add(New ValueTuple(Of Decimal, Integer)(0, tempDay))
                                             End If
                                         Next
                                     End If

@@ -223,18 +223,16 @@ Public Class F_DocLigne
                     ' False keeps this order line from loading its drop-ship link. As a sale line
                     ' it also skips the purchase-only queries, so these wrappers never load
                     ' further linked lines.
-                    Dim DocLigne As New F_DocLigne(IBODocumentLigneVente, False)
                     'Liste des bons de commande
-                    _DocLignesVentesBC.Add(DocLigne)
+                    _DocLignesVentesBC.Add(New F_DocLigne(IBODocumentLigneVente, False))
                 Next
 
                 'Récupération de toutes les préparations de livraison liées à l'article
                 For Each IBODocumentLigneVente As Objets100cLib.IBODocumentVenteLigne3 In .FactoryDocumentLigne.QueryArticle(_IBODocumentAchatLigne.Article, New DateTime(1900, 1, 1), New DateTime(2999, 1, 1), Objets100cLib.DocumentType.DocumentTypeVentePrepaLivraison, Objets100cLib.DocumentType.DocumentTypeVentePrepaLivraison)
                     ' Same rule as the order lines above: False and a sale line together keep
                     ' nesting at one level.
-                    Dim DocLigne As New F_DocLigne(IBODocumentLigneVente, False)
                     'Liste des préparations de livraison
-                    _DocLignesVentesPL.Add(DocLigne)
+                    _DocLignesVentesPL.Add(New F_DocLigne(IBODocumentLigneVente, False))
                 Next
             End With
         End If

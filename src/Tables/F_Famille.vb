@@ -51,8 +51,7 @@ Namespace Tables
             ' first wrapper built for a code is the one every later caller gets until ClearCache
             ' runs.
             If (Not _Cache.ContainsKey(Key)) Then
-                Dim x As New F_Famille(IBOFamille)
-                _Cache.Add(Key, x)
+                _Cache.Add(Key, New F_Famille(IBOFamille))
             End If
 
             Return _Cache(Key)

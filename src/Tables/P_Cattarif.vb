@@ -22,8 +22,7 @@ Public Class P_Cattarif
         If IBPCategorieTarif Is Nothing Then Return Nothing
         Dim key As String = IBPCategorieTarif.CT_Intitule
         If _cache.ContainsKey(key) = False Then
-            Dim obj As New P_Cattarif(IBPCategorieTarif)
-            _cache.Add(key, obj)
+            _cache.Add(key, New P_Cattarif(IBPCategorieTarif))
         End If
         Return _cache(key)
     End Function

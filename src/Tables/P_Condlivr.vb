@@ -22,8 +22,7 @@ Public Class P_Condlivr
         If IBPConditionLivraison Is Nothing Then Return Nothing
         Dim key As String = IBPConditionLivraison.C_Intitule
         If _cache.ContainsKey(key) = False Then
-            Dim obj As New P_Condlivr(IBPConditionLivraison)
-            _cache.Add(key, obj)
+            _cache.Add(key, New P_Condlivr(IBPConditionLivraison))
         End If
         Return _cache(key)
     End Function

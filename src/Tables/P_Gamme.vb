@@ -22,12 +22,11 @@ Public Class P_Gamme
     ''' </summary>
     Public Shared Function Read(ByRef IBPGamme As Objets100cLib.IBPGamme) As P_Gamme
         If IBPGamme Is Nothing Then Return Nothing
-        Dim Code As String = IBPGamme.G_Intitule
-        If Not _Cache.ContainsKey(Code) Then
-            Dim Entity As New P_Gamme(IBPGamme)
-            _Cache.Add(Code, Entity)
+        Dim Key As String = IBPGamme.G_Intitule
+        If Not _Cache.ContainsKey(Key) Then
+            _Cache.Add(Key, New P_Gamme(IBPGamme))
         End If
-        Return _Cache(Code)
+        Return _Cache(Key)
     End Function
 
     Private Sub New(IBPGamme As Objets100cLib.IBPGamme)
