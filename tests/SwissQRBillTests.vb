@@ -115,12 +115,12 @@ Public Class SwissQRBillTests
         Dim PngSignature As Byte() = {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA}
         Using C As New Company
             Dim Picture As Byte() = MakeBill(C, New Dictionary(Of String, String) From {{"Banque", "FAUX"}})
-            Assert.Equal(PngSignature, Picture.Take(8).ToArray())
+            Assert.Equal(PngSignature, Picture.Take(PngSignature.Length).ToArray())
             Assert.Throws(Of KeyNotFoundException)(Function() C.Facture.InfoLibre("RefQR"))
         End Using
         ' A header read without its valuation has no amount to bill.
         Using C As New Company
-            Assert.Equal(PngSignature, MakeBill(C, New Dictionary(Of String, String), IgnoreValorisation:=True).Take(8).ToArray())
+            Assert.Equal(PngSignature, MakeBill(C, New Dictionary(Of String, String), IgnoreValorisation:=True).Take(PngSignature.Length).ToArray())
         End Using
     End Sub
 

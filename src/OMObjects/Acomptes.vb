@@ -55,8 +55,8 @@ Namespace OMObjects
                 If _Acompte01 Is Nothing Then
                     ' Indexes start at 1, so slot N exists only when Count is at least N. With
                     ' Count = 3, slots 01 to 03 fill and 04 to 10 return Nothing.
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H1 Then
-                        _Acompte01 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H1), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 1 Then
+                        _Acompte01 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(1), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 ' Nothing when the slot is past Count. The cache stays empty in that case, so the
@@ -69,8 +69,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte02() As OMObjects.DocumentAcompte
             Get
                 If _Acompte02 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H2 Then
-                        _Acompte02 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H2), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 2 Then
+                        _Acompte02 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(2), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte02
@@ -81,8 +81,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte03() As OMObjects.DocumentAcompte
             Get
                 If _Acompte03 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H3 Then
-                        _Acompte03 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H3), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 3 Then
+                        _Acompte03 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(3), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte03
@@ -93,8 +93,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte04() As OMObjects.DocumentAcompte
             Get
                 If _Acompte04 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H4 Then
-                        _Acompte04 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H4), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 4 Then
+                        _Acompte04 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(4), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte04
@@ -105,8 +105,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte05() As OMObjects.DocumentAcompte
             Get
                 If _Acompte05 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H5 Then
-                        _Acompte05 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H5), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 5 Then
+                        _Acompte05 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(5), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte05
@@ -117,8 +117,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte06() As OMObjects.DocumentAcompte
             Get
                 If _Acompte06 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H6 Then
-                        _Acompte06 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H6), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 6 Then
+                        _Acompte06 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(6), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte06
@@ -129,8 +129,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte07() As OMObjects.DocumentAcompte
             Get
                 If _Acompte07 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H7 Then
-                        _Acompte07 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H7), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 7 Then
+                        _Acompte07 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(7), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte07
@@ -141,8 +141,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte08() As OMObjects.DocumentAcompte
             Get
                 If _Acompte08 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H8 Then
-                        _Acompte08 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H8), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 8 Then
+                        _Acompte08 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(8), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte08
@@ -153,8 +153,8 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte09() As OMObjects.DocumentAcompte
             Get
                 If _Acompte09 Is Nothing Then
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &H9 Then
-                        _Acompte09 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&H9), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 9 Then
+                        _Acompte09 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(9), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte09
@@ -165,10 +165,10 @@ Namespace OMObjects
         <System.ComponentModel.TypeConverterAttribute(GetType(System.ComponentModel.ExpandableObjectConverter))> Public ReadOnly Property Acompte10() As OMObjects.DocumentAcompte
             Get
                 If _Acompte10 Is Nothing Then
-                    ' &HA is 10, the last slot, read only when there are at least ten down
+                    ' The tenth and last slot, read only when there are at least ten down
                     ' payments.
-                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= &HA Then
-                        _Acompte10 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(&HA), Objets100cLib.IBODocumentAcompte3))
+                    If _Acomptes IsNot Nothing AndAlso _Acomptes.Count >= 10 Then
+                        _Acompte10 = New OMObjects.DocumentAcompte(DirectCast(_Acomptes.Item(10), Objets100cLib.IBODocumentAcompte3))
                     End If
                 End If
                 Return _Acompte10

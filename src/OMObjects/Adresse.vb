@@ -97,19 +97,19 @@ Namespace OMObjects
                 ' VB string comparison treats Nothing as equal to "", so a field returning Nothing
                 ' is skipped like an empty one.
                 If (Me.Adresse <> "") Then
-                    AdresseMultiLigne = AdresseMultiLigne + Me.Adresse + Chr(13) + Chr(10)
+                    AdresseMultiLigne = AdresseMultiLigne + Me.Adresse + vbCrLf
                 End If
                 If (Me.Complement <> "") Then
-                    AdresseMultiLigne = AdresseMultiLigne + Me.Complement + Chr(13) + Chr(10)
+                    AdresseMultiLigne = AdresseMultiLigne + Me.Complement + vbCrLf
                 End If
                 If (Me.CodeRegion <> "") Then
-                    AdresseMultiLigne = AdresseMultiLigne + Me.CodeRegion + Chr(13) + Chr(10)
+                    AdresseMultiLigne = AdresseMultiLigne + Me.CodeRegion + vbCrLf
                 End If
                 If (Me.CodePotalVille <> "") Then
-                    AdresseMultiLigne = AdresseMultiLigne + Me.CodePotalVille + Chr(13) + Chr(10)
+                    AdresseMultiLigne = AdresseMultiLigne + Me.CodePotalVille + vbCrLf
                 End If
                 If (Me.Pays <> "") Then
-                    AdresseMultiLigne = AdresseMultiLigne + Me.Pays + Chr(13) + Chr(10)
+                    AdresseMultiLigne = AdresseMultiLigne + Me.Pays + vbCrLf
                 End If
                 Return AdresseMultiLigne
             End Get

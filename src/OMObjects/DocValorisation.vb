@@ -64,10 +64,10 @@ Namespace OMObjects
           IncludeInTotals = True
           If Not CPTAApplication Is Nothing AndAlso CPTAApplication.FactoryTaxe.ExistCode(Taxe.Code) Then
             tax = CPTAApplication.FactoryTaxe.ReadCode(Taxe.Code)
-            ' Only a tax whose type read from the accounting application is neither 0 nor
-            ' TaxeTypeTVAEncaiss is dropped from the four base totals. It still gets its slot in
-            ' _Taxe and is still found by the lookups by code.
-            If Not tax Is Nothing AndAlso tax.TA_Type <> 0 And Not tax.TA_Type = Objets100cLib.TaxeType.TaxeTypeTVAEncaiss Then
+            ' Only a tax whose type read from the accounting application is neither
+            ' TaxeTypeTVADebit nor TaxeTypeTVAEncaiss is dropped from the four base totals. It
+            ' still gets its slot in _Taxe and is still found by the lookups by code.
+            If Not tax Is Nothing AndAlso tax.TA_Type <> Objets100cLib.TaxeType.TaxeTypeTVADebit And Not tax.TA_Type = Objets100cLib.TaxeType.TaxeTypeTVAEncaiss Then
               IncludeInTotals = False
             End If
           End If

@@ -64,7 +64,7 @@ Friend Class Tokens
             Select Case types(i)
                 Case SmallInt, Int, BigInt : _w.Write(New Byte() {&H26, types(i)})
                 Case Float, DateTime : _w.Write(New Byte() {types(i), 8})
-                Case Else : _w.Write(New Byte() {&HE7, &H40, &H1F, &H9, &H4, &HD0, &H0, &H34}) ' 8000 bytes, Latin1_General CI_AS
+                Case Else : _w.Write(New Byte() {NVarChar, &H40, &H1F, &H9, &H4, &HD0, &H0, &H34}) ' 8000 bytes, Latin1_General CI_AS
             End Select
             BVarChar(names(i))
         Next

@@ -276,7 +276,7 @@ Namespace Codecrete.SwissQRBill.Generator
             {Language.RM, {"Part da pajament", "Conto / Da pajar a", "Referenza", "Infurmaziuns supplementaras", "Da pajar da", "Valuta", "Import", "Quittanza"}}}
 
         Friend Shared Function Write(bill As Bill, payload As String, matrix As List(Of BitArray)) As Byte()
-            Dim f As String() = payload.Split(ChrW(10))
+            Dim f As String() = payload.Split(ControlChars.Lf)
             Dim lab As String() = Labels(If(bill.Format Is Nothing, Language.EN, bill.Format.Language))
             Dim c As New StringBuilder()
 
