@@ -12,9 +12,6 @@ Module ModuleMain
 
     Public Property SwissQRCodeConfiguration As SwissQRCodeConfiguration = New SwissQRCodeConfiguration
 
-    ''' <summary>
-    ''' Objet d'accès direct à la base de données ouverte par Sage CIAL 100c.
-    ''' </summary>
     Public Property DossierParamCial As Objets100cLib.IBPDossierParamCial
         Get
             ' Fetched only on the first read once sales is open; before that this returns
@@ -31,6 +28,9 @@ Module ModuleMain
         End Set
     End Property
 
+    ''' <summary>
+    ''' Objet d'accès direct à la base de données ouverte par Sage CIAL 100c.
+    ''' </summary>
     Public Property SageSQL As SageSQL = Nothing
 
     Public Property MultiMediaFolder As String = ""

@@ -97,7 +97,6 @@ Public Interface IBODocumentAchat3
     ''' </summary>
     <DispId(165)>
     Property ConditionLivraison() As <MarshalAs(UnmanagedType.Interface)> Objets100cLib.IBPConditionLivraison
-    'FIN PROPERTY: ConditionLivraison
 
 
     ''' <summary>
